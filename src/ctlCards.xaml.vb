@@ -111,7 +111,7 @@ Partial Public Class ctlCards
             pnlCards.Children.Add(newCanvas)
         End If
 
-        newCard.SetNo(Val(no), False)
+        newCard.SetNo(ctlCardsHands.Val(no), False)
         _nowCount += 1
 
         'サイズの大きいアニメーションを使用してカードを敷き詰める
@@ -183,7 +183,7 @@ Partial Public Class ctlCards
 
                 Dim tmp2() As String = Split(tmps(i), "|")
                 With carda
-                    .SetNo(Val(tmp2(0)), False)
+                    .SetNo(ctlCardsHands.Val(tmp2(0)), False)
                 End With
 
                 cans.Visibility = Windows.Visibility.Visible
