@@ -284,3 +284,33 @@ Public Class clsEnumMatchToBooleanConverter
         Return [Enum].Parse(targetType, checkValue)
     End Function
 End Class
+
+''' <summary>
+''' The picture of the bound card (a clsCard.CardNo), from the card catalogue.
+''' </summary>
+Public Class clsPathConverter
+    Implements IValueConverter
+    Public Function Convert(value As Object, targetType As Type, parameter As Object, culture As System.Globalization.CultureInfo) As Object Implements IValueConverter.Convert
+        Return clsCard.CardImage(CType(value, clsCard.CardNo))
+    End Function
+
+    Public Function ConvertBack(value As Object, targetType As Type, parameter As Object, culture As System.Globalization.CultureInfo) As Object Implements IValueConverter.ConvertBack
+        Throw New NotSupportedException
+    End Function
+End Class
+
+''' <summary>
+''' The label of a clsSettings.RevealSettingValue: value1 to value6 show as 1 to 6, Null as なし.
+''' </summary>
+Public Class clsRevealSettingValueConverter
+    Implements IValueConverter
+    Public Function Convert(value As Object, targetType As Type, parameter As Object, culture As System.Globalization.CultureInfo) As Object Implements IValueConverter.Convert
+        Dim v As clsSettings.RevealSettingValue = CType(value, clsSettings.RevealSettingValue)
+        If v = clsSettings.RevealSettingValue.Null Then Return "なし"
+        Return (CInt(v) + 1).ToString
+    End Function
+
+    Public Function ConvertBack(value As Object, targetType As Type, parameter As Object, culture As System.Globalization.CultureInfo) As Object Implements IValueConverter.ConvertBack
+        Throw New NotSupportedException
+    End Function
+End Class
