@@ -135,8 +135,8 @@ Partial Public Class ctlCardsHands
 
             For j As Integer = pnlCards.Children.Count - 1 To allcards.Count Step -1
                 pnlCards.Children(j).Visibility = Visibility.Hidden
-                _nowCount -= 1
             Next
+            _nowCount = allcards.Count
         End If
     End Sub
     ''' <summary>

@@ -34,10 +34,11 @@ Public Class ctlChoice
       pnlChoice.Rows = choiceCount
     Else
       pnlChoice.Columns = 2
-      pnlChoice.Rows = choiceCount \ 2
+      pnlChoice.Rows = (choiceCount + 1) \ 2
     End If
 
     For i As Integer = 0 To _tgl.Count - 1
+      _tgl(i).IsChecked = False
       If i < choiceCount Then
         If choiceCount <= 3 Then
           _tgl(i).Width = 100
@@ -45,7 +46,6 @@ Public Class ctlChoice
           _tgl(i).Width = 75
         End If
 
-        _tgl(i).IsChecked = False
         _tgl(i).Content = dt(i + Index_Index + 2)
         _tgl(i).Visibility = Windows.Visibility.Visible
       Else
@@ -81,8 +81,9 @@ Public Class ctlChoice
       ' Sends the clicked button's index as a string, for example "2".
       RaiseEvent Click(Array.IndexOf(_tgl, tgl).ToString())
     Else
-      ' OK is enabled only when exactly the required number of buttons is checked.
-      btnOK.IsEnabled = (_select = Array.FindAll(_tgl, Function(t) CBool(t.IsChecked)).Count)
+      ' OK is enabled when exactly the required number of buttons is checked; a negative pick
+      ' count takes any number.
+      btnOK.IsEnabled = (_select < 0 OrElse _select = Array.FindAll(_tgl, Function(t) CBool(t.IsChecked)).Count)
     End If
   End Sub
 
