@@ -139,6 +139,7 @@ Module GameServer
         If c.Seat < 0 Then Exit Sub
         c.Seat = -1
         c.IsReady = False
+        Send(c, "MEGINDX", "-1")
         SendPlayerList(c.Board)
     End Sub
 
@@ -228,6 +229,7 @@ Module GameServer
                     o.Seat = -1
                     o.IsReady = False
                     Send(o, "MEGTESE")
+                    Send(o, "MEGINDX", "-1")
                 Next
                 SendPlayerList(c.Board)
 
