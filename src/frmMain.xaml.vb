@@ -154,6 +154,7 @@ Partial Public Class frmMain
             AddHandler _timeConnect.Tick, AddressOf TimerConnect_Tick
             cardTrash.SetNo(clsCard.CardNo.Trash, False)
             SetArray()
+            pnlPlayerInfoData.ClearAll()
             Canvas.SetLeft(selThree, (800 - selThree.Width) / 2)
             Canvas.SetLeft(pnlSettingTreasure, (Width - pnlSettingTreasure.Width) / 2)
             Canvas.SetLeft(pnlSettingReveal, (Width - pnlSettingReveal.Width) / 2)
@@ -635,7 +636,7 @@ Partial Public Class frmMain
         Loop Until Not _connectConIdx.Contains(sendNo)
 
         SendData(String.Join(vbTab, ("MEGSCOCO" & vbTab & sendNo.ToString).Split(vbTab)))
-        _connectConIdx.Add(sendNo)
+        If _gameBoardIndex >= 0 Then _connectConIdx.Add(sendNo)
         _timeConnect.Start()
     End Sub
 
@@ -919,6 +920,7 @@ Partial Public Class frmMain
                             RemoveHandler _supply(24).Click, AddressOf pnlNonSupply_Click
                         Case 1
                             _supply(24).SetNo(dt(dt.Count - 1))
+                            RemoveHandler _supply(24).Click, AddressOf pnlNonSupply_Click
                             AddHandler _supply(24).Click, AddressOf pnlNonSupply_Click
                         Case Else
                             _supply(24).SetNo(clsCard.CardNo.NotSupply)
