@@ -1,8 +1,8 @@
 ' STAND-IN for the game server, which is outside this project and cannot be had here. It is not
 ' a game: it lets the client connect, stay connected, chat, see who is there, take and leave
-' seats, set the game options and move between boards, every answer computed from what it has
-' received. It deals, plays and scores nothing, so the board display, prompts and game end need
-' the real game server.
+' seats, set the game and supply options and move between boards, every answer computed from what
+' it has received. It deals, plays and scores nothing: the frames of the board display, prompts
+' and game end are typed at its console, one line a frame to every joined client, "\t" for a tab.
 '
 ' Frames: a little-endian Int32 byte count, then that many bytes of UTF-16LE text; fields are
 ' separated by tabs. The client's frames start with "DOMI_", the answers carry no prefix.
@@ -35,6 +35,10 @@ Module GameServer
     Private ReadOnly _lock As New Object
     Private ReadOnly _clients As New List(Of Client)
     Private ReadOnly _boardText As String() = Enumerable.Repeat(String.Empty, BoardCount).ToArray()
+    ''' <summary>Per board: colony, potion cost, bane card number and shelter.</summary>
+    Private ReadOnly _supplyOptions As String()() = Enumerable.Range(0, BoardCount).Select(Function(b) New String() {"0", "0", "0", "0"}).ToArray()
+    ''' <summary>Per board: empty for a new supply, "*" for the previous one, else the preset's name.</summary>
+    Private ReadOnly _supplyChoice As String() = Enumerable.Repeat(String.Empty, BoardCount).ToArray()
     Private _lastCl As Integer = 0
 
     Sub Main(args As String())
@@ -42,6 +46,24 @@ Module GameServer
         Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()
         Console.WriteLine("Stand-in game server listening on 127.0.0.1:" & port.ToString)
+        ' A foreground thread, so the server goes on when the console's input ends.
+        Dim acceptor As New Thread(Sub() Accept(listener))
+        acceptor.Start()
+        Dim line As String = Console.ReadLine()
+        While line IsNot Nothing
+            ' An empty frame would count as a disconnect at the client.
+            If line <> String.Empty Then
+                SyncLock _lock
+                    For Each o As Client In Joined()
+                        Send(o, line.Replace("\t", vbTab))
+                    Next
+                End SyncLock
+            End If
+            line = Console.ReadLine()
+        End While
+    End Sub
+
+    Private Sub Accept(listener As TcpListener)
         Do
             Dim c As New Client With {.Tcp = listener.AcceptTcpClient()}
             c.Stream = c.Tcp.GetStream()
@@ -135,6 +157,14 @@ Module GameServer
         Next
     End Sub
 
+    ''' <summary>MEGSTSP: the board's four options, fan and ban flags off, and its supply choice.</summary>
+    Private Sub SendSupply(board As Integer, clients As List(Of Client))
+        Dim fields As String() = {"MEGSTSP"}.Concat(_supplyOptions(board)).Concat({"False", "False", _supplyChoice(board)}).ToArray()
+        For Each o As Client In clients
+            Send(o, fields)
+        Next
+    End Sub
+
     Private Sub LeaveSeat(c As Client)
         If c.Seat < 0 Then Exit Sub
         c.Seat = -1
@@ -164,6 +194,7 @@ Module GameServer
                 Send(c, "MEGVIEW", "0")
                 Send(c, {"MEGGMPA"}.Concat(_boardText).ToArray())
                 Send(c, "MEGCHBN", "True")
+                SendSupply(c.Board, New List(Of Client) From {c})
                 SendConnectList()
 
             Case "MEGSRECO"
@@ -245,12 +276,26 @@ Module GameServer
 
             Case "MEFCNGM"
                 Dim board As Integer = CInt(dt(1))
-                If board >= 0 AndAlso board < BoardCount AndAlso board <> c.Board Then
+                Dim moved As Boolean = board >= 0 AndAlso board < BoardCount AndAlso board <> c.Board
+                If moved Then
+                    ' The client brings its sit button back only on MEGTESE.
+                    If c.Seat >= 0 Then Send(c, "MEGTESE")
                     LeaveSeat(c)
                     c.Board = board
                     SendPlayerList(board)
                 End If
                 Send(c, "MEFCNGM", c.Board.ToString)
+                If moved Then SendSupply(board, New List(Of Client) From {c})
+
+            Case "MEGSTSP"
+                ' Only the options ("P") are kept; card and set changes ("C", "S", "A") are not.
+                If dt(1) <> "P" Then Exit Sub
+                _supplyOptions(c.Board) = dt.Skip(2).Take(4).ToArray()
+                SendSupply(c.Board, OnBoard(c.Board))
+
+            Case "MEGSTPS"
+                _supplyChoice(c.Board) = If(dt(1) = Chr(11), "*", dt(1))
+                SendSupply(c.Board, OnBoard(c.Board))
 
             Case "MEGGMDE"
                 Dim board As Integer = CInt(dt(1))
