@@ -158,7 +158,7 @@ Module GameServer
     End Sub
 
     ''' <summary>MEGSTSP: the board's four options, fan and ban flags off, and its supply choice.</summary>
-    Private Sub SendSupply(board As Integer, clients As List(Of Client))
+    Private Sub SendSupply(board As Integer, clients As IEnumerable(Of Client))
         Dim fields As String() = {"MEGSTSP"}.Concat(_supplyOptions(board)).Concat({"False", "False", _supplyChoice(board)}).ToArray()
         For Each o As Client In clients
             Send(o, fields)
@@ -194,7 +194,7 @@ Module GameServer
                 Send(c, "MEGVIEW", "0")
                 Send(c, {"MEGGMPA"}.Concat(_boardText).ToArray())
                 Send(c, "MEGCHBN", "True")
-                SendSupply(c.Board, New List(Of Client) From {c})
+                SendSupply(c.Board, {c})
                 SendConnectList()
 
             Case "MEGSRECO"
@@ -285,7 +285,7 @@ Module GameServer
                     SendPlayerList(board)
                 End If
                 Send(c, "MEFCNGM", c.Board.ToString)
-                If moved Then SendSupply(board, New List(Of Client) From {c})
+                If moved Then SendSupply(board, {c})
 
             Case "MEGSTSP"
                 ' Only the options ("P") are kept; card and set changes ("C", "S", "A") are not.
