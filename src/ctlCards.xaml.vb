@@ -85,10 +85,10 @@ Partial Public Class ctlCards
         Dim perDistance As Double = (nowCount + 1) * WidthCards - MeWidth
 
         Dim cardWidth As Double
-        ' perDistance is how far nowCount+1 full-width cards overrun the row. If they fit, no
-        ' overlap is needed. Otherwise the overrun is shared by nowCount gaps: 4 cards of 100 in
-        ' 349 overlap by 51 / 3 = 17 each.
-        If perDistance < 0 Then
+        ' perDistance is how far nowCount+1 full-width cards overrun the row. If they fit, or the
+        ' first card has no gap to share it, no overlap is needed. Otherwise the overrun is shared
+        ' by nowCount gaps: 4 cards of 100 in 349 overlap by 51 / 3 = 17 each.
+        If perDistance < 0 OrElse nowCount = 0 Then
             perDistance = 0
             cardWidth = MeWidth - nowCount * WidthCards
         Else
@@ -156,9 +156,9 @@ Partial Public Class ctlCards
             Dim tmps() As String = cards.Split(","c)
             Dim widths As Double = (tmps.Count * WidthCards) - MeWidth
             _widthCards = tmps.Count * WidthCards
-            ' Fitting cards need no overlap. Otherwise _widthCards shrinks to MeWidth and the
-            ' overrun is shared by n-1 gaps, so 4 cards of 100 in 349 start 83 apart.
-            If widths < 0 Then
+            ' Fitting cards, or a single one, need no overlap. Otherwise _widthCards shrinks to
+            ' MeWidth and the overrun is shared by n-1 gaps, so 4 cards of 100 in 349 start 83 apart.
+            If widths < 0 OrElse tmps.Count = 1 Then
                 widths = 0
             Else
                 _widthCards -= widths
@@ -179,6 +179,8 @@ Partial Public Class ctlCards
                     pnlCards.Children.Add(cans)
                 End If
 
+                ' An animation left by AddCards or RemoveCard would outrank the local margin.
+                cans.BeginAnimation(FrameworkElement.MarginProperty, Nothing)
                 cans.Margin = New Windows.Thickness((WidthCards - widths) * i, 0, 0, 0)
 
                 Dim tmp2() As String = Split(tmps(i), "|")
@@ -193,8 +195,8 @@ Partial Public Class ctlCards
             For i As Integer = pnlCards.Children.Count - 1 To tmps.Count Step -1
                 ' Canvases beyond the list are hidden, not removed, so later calls can reuse them.
                 pnlCards.Children(i).Visibility = Windows.Visibility.Hidden
-                _nowCount -= 1
             Next
+            _nowCount = tmps.Count
         End If
 
         If _maxWidth < 0 Then Exit Sub
@@ -285,6 +287,7 @@ Partial Public Class ctlCards
             cvs.Margin = New Windows.Thickness(MeWidth, 0, 0, 0)
         Next
         _nowCount = 0
+        _widthCards = 0
     End Sub
 
 #End Region

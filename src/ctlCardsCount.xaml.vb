@@ -68,7 +68,9 @@ Partial Public Class ctlCardsCount
                 Dim tmp2() As String = tmp.Split("*"c)
                 Dim pca As Canvas = Nothing
                 If pnlCards.Children.Count > i Then
-                    pca = TryCast(pnlCards.Children(i), Canvas)
+                    ' With IsItiran the children run from the last entry to the first, so entry i
+                    ' takes the child that far from the end of those kept.
+                    pca = TryCast(pnlCards.Children(If(Me.IsItiran, Math.Min(tmps.Count, pnlCards.Children.Count) - 1 - i, i)), Canvas)
                 Else
                     ' A new canvas starts one card width past the ones already present.
                     pca = New Canvas With {.Margin = New System.Windows.Thickness(pnlCards.Children.Count * ctlCardBase.CardWidth, 0, 0, 0)}
@@ -104,12 +106,11 @@ Partial Public Class ctlCardsCount
         If distance <= 0 Then distance = 0
         Dim num As Integer = 0
         For Each cvs As Canvas In pnlCards.Children
-            ' Children are placed from the right, with child num getting CardCount - num - 1
-            ' steps. With the numbers above, child 0 sits at 149 and child 1 at 74.5; the last
-            ' child keeps the margin it was created with.
-            If num < CardCount - 1 Then
-                cvs.Margin = New System.Windows.Thickness((CardCount - num - 1) * ctlCardBase.CardWidth - ((CardCount - num - 1) * distance), 0, 0, 0)
-            End If
+            ' With IsItiran children are placed from the right, with child num getting
+            ' CardCount - num - 1 steps: with the numbers above, child 0 sits at 149, child 1 at
+            ' 74.5 and child 2 at 0. Without it child num gets num steps, from the left.
+            Dim steps As Integer = If(Me.IsItiran, CardCount - num - 1, num)
+            cvs.Margin = New System.Windows.Thickness(steps * ctlCardBase.CardWidth - (steps * distance), 0, 0, 0)
             num += 1
         Next
     End Sub

@@ -63,7 +63,8 @@ Partial Public Class ctlCardsHands
         ' sits at 75*i.
         Dim CardSet As Double = (card_pos + 1) * cardWidth - MeWidth
         Dim lastCardSet As Double
-        If CardSet < 0 Then
+        ' The first card has no gap to share an overflow, so it never overlaps.
+        If CardSet < 0 OrElse card_pos = 0 Then
             CardSet = 0
             ' This is the free space right of the new slot, used only for the slide time. With 2
             ' cards it is 399-200 = 199, giving 199*0.7+200 = 339 ms.
@@ -113,8 +114,8 @@ Partial Public Class ctlCardsHands
         cCard.Visibility = Visibility.Visible
     End Sub
     ''' <summary>
-    ''' Entries are comma separated as "no|...". Each entry is written into an existing canvas by
-    ''' index, and none are created here.
+    ''' Entries are comma separated as "no|...". Each entry is written into the canvas at its index,
+    ''' created when missing, and placed where AddCards would have put it.
     ''' </summary>
     Public Sub SetCards(ByVal cards As String)
         If String.IsNullOrEmpty(cards) Then
@@ -125,11 +126,28 @@ Partial Public Class ctlCardsHands
             Dim data As String()
             Dim card As ctlCardBase
             Dim cCard As Canvas
+            Dim cardWidth As Double = ctlCardBase.CardWidth
+            Dim CardSet As Double = allcards.Count * cardWidth - MeWidth
+            If CardSet < 0 OrElse allcards.Count = 1 Then
+                CardSet = 0
+            Else
+                CardSet = Int(CardSet / (allcards.Count - 1))
+            End If
             For i As Integer = 0 To allcards.Count - 1
-                cCard = TryCast(pnlCards.Children(i), Canvas)
-                card = TryCast(cCard.Children(0), ctlCardBase)
+                If i < pnlCards.Children.Count Then
+                    cCard = TryCast(pnlCards.Children(i), Canvas)
+                    card = TryCast(cCard.Children(0), ctlCardBase)
+                Else
+                    card = New ctlCardBase
+                    cCard = New Canvas
+                    AddHandler card.Click, AddressOf Card_Click
+                    cCard.Children.Add(card)
+                    pnlCards.Children.Add(cCard)
+                End If
                 data = Split(allcards(i), "|")
                 card.SetNo(Val(data(0)), False)
+                cCard.BeginAnimation(Canvas.MarginProperty, Nothing)
+                cCard.Margin = New Thickness(i * cardWidth - i * CardSet, 0, 0, 0)
                 cCard.Visibility = Visibility.Visible
             Next
 
@@ -244,9 +262,10 @@ Partial Public Class ctlCardsHands
             Next
         Else
             For Each ccard In pnlCards.Children
-                ' Reverse order puts child 0 furthest right. The child at CardCount-1 keeps its
-                ' current margin.
-                If i < CardCount - 1 Then
+                ' Reverse order puts child 0 furthest right and the child at CardCount-1 at 0. An
+                ' animation left by AddCards would outrank the local margin, so it is cleared.
+                If i < CardCount Then
+                    ccard.BeginAnimation(Canvas.MarginProperty, Nothing)
                     ccard.Margin = New Thickness((CardCount - i - 1) * cardWidth - (CardCount - i - 1) * lastCardSet, 0, 0, 0)
                 End If
                 i += 1

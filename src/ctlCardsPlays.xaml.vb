@@ -100,9 +100,9 @@ Public Class ctlCardsPlays
         ' fifth card (index 4) gives 500 - 400 = 100.
         Dim spaceanime As Double = (index + 1) * ctlCardBase.CardWidth - MeWidth
         Dim showWidth As Double
-        ' The row still fits. showWidth is the free space right of the new slot, and it sets how
-        ' long the slide-in takes.
-        If spaceanime < 0 Then
+        ' The row still fits, or this is the first card, which has no gap to share an overflow.
+        ' showWidth is the free space right of the new slot, and it sets how long the slide-in takes.
+        If spaceanime < 0 OrElse index = 0 Then
             spaceanime = 0
             showWidth = MeWidth - index * ctlCardBase.CardWidth
         Else
@@ -194,12 +194,18 @@ Public Class ctlCardsPlays
             Exit Sub
         End If
 
-        ' Comma-separated "no|choice" entries. Nothing is moved or animated here; only card
-        ' content and visibility change.
+        ' Comma-separated "no|choice" entries. Each panel is placed at once, without animation,
+        ' where AddCards would have put it.
         Dim listCard As String() = cards.Split(CChar(","))
         Dim obj As ctlCardPlay
         Dim splitTemp As String()
         _nowCount = 0
+        Dim spaceanime As Double = listCard.Count * ctlCardBase.CardWidth - MeWidth
+        If spaceanime < 0 OrElse listCard.Count = 1 Then
+            spaceanime = 0
+        Else
+            spaceanime = CLng(spaceanime) / (listCard.Count - 1)
+        End If
 
         For n As Integer = 0 To listCard.Count - 1
 
@@ -232,6 +238,8 @@ Public Class ctlCardsPlays
                 End If
             End With
 
+            pnl.BeginAnimation(FrameworkElement.MarginProperty, Nothing)
+            pnl.Margin = New Thickness((n * ctlCardBase.CardWidth) - (n * spaceanime), 0, 0, 0)
             _nowCount += 1
             pnl.Visibility = Visibility.Visible
 
@@ -310,9 +318,11 @@ Public Class ctlCardsPlays
         Else
 
             For Each pnl As Canvas In pnlCards.Children
-                ' Panels are placed in reverse: the first child takes the rightmost slot. The last
-                ' counted card and any panels after it are left where they are.
-                If index < CardCount - 1 Then
+                ' Panels are placed in reverse: the first child takes the rightmost slot and the
+                ' last counted card slot 0. Panels after it are left where they are. An animation
+                ' left by AddCards would outrank the local margin, so it is cleared.
+                If index < CardCount Then
+                    pnl.BeginAnimation(FrameworkElement.MarginProperty, Nothing)
                     pnl.Margin = New Thickness(((CardCount - index - 1) * ctlCardBase.CardWidth) - ((CardCount - index - 1) * spaceanime), 0, 0, 0)
                 End If
                 index += 1
