@@ -279,6 +279,8 @@ Public Class clsEnumMatchToBooleanConverter
     Public Function ConvertBack(value As Object, targetType As Type, parameter As Object, culture As System.Globalization.CultureInfo) As Object Implements IValueConverter.ConvertBack
         Dim checkValue As String = CStr(parameter)
         If String.IsNullOrEmpty(checkValue) Then Return DependencyProperty.UnsetValue
+        ' A toggle being unchecked names no value; the one being checked writes its own.
+        If Not CBool(value) Then Return Binding.DoNothing
 
         ' Returns the member named by the parameter, parsed against the binding's target type.
         Return [Enum].Parse(targetType, checkValue)

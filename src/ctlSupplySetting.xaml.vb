@@ -224,9 +224,10 @@ Public Class ctlSupplySetting
         ' One-shot: each burst of changes sends one "P" message.
         _time.IsEnabled = False
 
+        ' Before the server's data no bane is selected, which is sent as the random item's None.
         Dim cbo As ComboBoxItem = CType(cboBane.SelectedItem, ComboBoxItem)
         Dim dt() As String = {"P", CType(cboColony.SelectedIndex, Integer).ToString, CType(cboPotionCost.SelectedIndex, Integer).ToString _
-                              , CType(cbo.Tag, Integer).ToString, CType(cboShelter.SelectedIndex, Integer).ToString}
+                              , CType(If(cbo Is Nothing, clsCard.CardNo.None, cbo.Tag), Integer).ToString, CType(cboShelter.SelectedIndex, Integer).ToString}
         RaiseEvent SendData(Join(dt, vbTab))
     End Sub
 

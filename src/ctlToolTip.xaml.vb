@@ -81,12 +81,14 @@ Partial Public Class ctlToolTip
     ''' </summary>
     Private Sub ShowToolTip(ByVal isShowImage As Boolean)
         If isShowImage Then
+            pnlToolTipImage.Visibility = Visibility.Visible
             pnlToolTipText.Visibility = Visibility.Collapsed
             Me.MinHeight = 0
             Me.Width = Double.NaN
         Else
             Me.MinHeight = 240
             Me.Width = 190
+            pnlToolTipText.Visibility = Visibility.Visible
             pnlToolTipImage.Visibility = Visibility.Collapsed
         End If
     End Sub
