@@ -60,6 +60,11 @@ Partial Public Class frmInit
             txtPlayer.Focus()
             Exit Sub
         End If
+        If Not Integer.TryParse(txtPort.Text, PortNo) Then
+            MsgBox("ポート番号は数字で入力してください", MsgBoxStyle.Exclamation)
+            txtPort.Focus()
+            Exit Sub
+        End If
 
         '設定へプレイヤー名をセットする
         clsSettings.ReadSetting()
@@ -74,8 +79,7 @@ Partial Public Class frmInit
         ServerName = txtServer.Text
         cs.IPAddress = txtIP.Text
         IPAddress = txtIP.Text
-        ' CInt rounds ("12.6" gives 13) and throws on non-numeric text; by then the fields above
-        ' are changed, but WriteSetting and Close are skipped.
+        ' The port was checked to be a whole number before anything was changed.
         cs.PortNo = CInt(txtPort.Text)
         PortNo = CInt(txtPort.Text)
         cs = Nothing

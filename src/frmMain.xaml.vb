@@ -1384,11 +1384,10 @@ Partial Public Class frmMain
         txtNotConnect.Text = String.Empty
         ResetGame()
 
-        frmMain_Loaded(Nothing, Nothing)
-        _isReConnecting = False
-
+        ' The old connection is closed before the new one opens, so the END its listener reports
+        ' is handled while reconnecting and cannot clear the new connection's frames.
         If ts IsNot Nothing Then
-            If ts.Connected Then ts.Close()
+            ts.Close()
         End If
         ts = Nothing
 
@@ -1396,6 +1395,9 @@ Partial Public Class frmMain
             ts2.Abort()
             ts2 = Nothing
         End If
+
+        frmMain_Loaded(Nothing, Nothing)
+        _isReConnecting = False
 
         clsSound.IsNotSound = mnuSound.IsChecked
     End Sub
