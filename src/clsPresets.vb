@@ -227,7 +227,7 @@ Public Class clsPresets
 		' handled by the inner Catch instead: the user is warned, _preset keeps what it held
 		' before, and nothing is written.
 		Try
-			Using fs As New IO.FileStream(filePath, IO.FileMode.Open)
+			Using fs As New IO.FileStream(filePath, IO.FileMode.Open, IO.FileAccess.Read)
 				Try
 					' On success the whole clsPreset is replaced, IsLock included, so values set
 					' before the read are lost.

@@ -250,7 +250,7 @@ Public Class clsSettings
         Dim xs = New System.Xml.Serialization.XmlSerializer(GetType(clsSetting))
         Try
             ' 読み込む XML ファイルを開く
-            Using fs = New System.IO.FileStream(filePath, IO.FileMode.Open)
+            Using fs = New System.IO.FileStream(filePath, IO.FileMode.Open, IO.FileAccess.Read)
                 ' XML テキストファイルから読み込み、逆シリアル化
                 _setting = CType(xs.Deserialize(fs), clsSetting)
             End Using
