@@ -9,14 +9,14 @@ Partial Public Class ctlSelector
   Public Event Click(index As Integer)
 
   Public Sub SetData(dt() As String)
-    Dim b1ter, b2ter As Boolean
+    Dim viewOnly As Boolean
     ' Counts entries past the first 13. The second card shows only when there are 15 or more
     ' entries.
     Dim n As Integer = dt.Count - 8 - 5
 
     ' "5" here hides both confirm buttons and makes both cards view-only. Otherwise dt needs at
     ' least 13 entries.
-    b1ter = dt(5) = "5"
+    viewOnly = dt(5) = "5"
 
     txtTitle.Text = dt(10)
     If n < 2 Then
@@ -24,7 +24,7 @@ Partial Public Class ctlSelector
     Else
       crd2.Visibility = Windows.Visibility.Visible
     End If
-    If b1ter Then
+    If viewOnly Then
       pnlOK1.Visibility = Windows.Visibility.Collapsed
       pnlOK2.Visibility = Windows.Visibility.Collapsed
     Else
@@ -42,9 +42,9 @@ Partial Public Class ctlSelector
       End If
     End If
     If dt.Count >= 14 Then
-      crd1.SetData(dt(13), b1ter)
+      crd1.SetData(dt(13), viewOnly)
       If dt.Count >= 15 Then
-        crd2.SetData(dt(14), b1ter)
+        crd2.SetData(dt(14), viewOnly)
       End If
     End If
   End Sub
@@ -56,7 +56,7 @@ Partial Public Class ctlSelector
     ' buttons report -1 and -2.
     RaiseEvent Click(index + 2)
   End Sub
-  Private Sub btnOK_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles btnOK1.Click
+  Private Sub btnOK1_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles btnOK1.Click
     RaiseEvent Click(-1)
   End Sub
   Private Sub btnOK2_Click(sender As Object, e As System.Windows.RoutedEventArgs) Handles btnOK2.Click

@@ -10,14 +10,14 @@ Partial Public Class ctlSelectorMulti
     Public Sub SetData(ByVal dt As String())
         ' When true, both OK buttons are hidden and dt(11) and dt(12) are never read; the flag
         ' also goes to every card.
-        Dim isOK As Boolean = (dt(5) = "5")
+        Dim viewOnly As Boolean = (dt(5) = "5")
         ' The first 13 entries are fixed fields; 16 entries give 3 cards, and entries past the
         ' sixth card are ignored.
         Dim lngCard As Integer = dt.Count - 8 - 5
 
         txtTitle.Text = dt(10)
 
-        If isOK Then
+        If viewOnly Then
             pnlOK1.Visibility = Windows.Visibility.Collapsed
             pnlOK2.Visibility = Windows.Visibility.Collapsed
         Else
@@ -29,37 +29,37 @@ Partial Public Class ctlSelectorMulti
         End If
 
         If lngCard >= 1 Then
-            crd1.SetData(dt(13), isOK)
+            crd1.SetData(dt(13), viewOnly)
             crd1.Visibility = Windows.Visibility.Visible
         Else
             crd1.Visibility = Windows.Visibility.Collapsed
         End If
         If lngCard >= 2 Then
-            crd2.SetData(dt(14), isOK)
+            crd2.SetData(dt(14), viewOnly)
             crd2.Visibility = Windows.Visibility.Visible
         Else
             crd2.Visibility = Windows.Visibility.Collapsed
         End If
         If lngCard >= 3 Then
-            crd3.SetData(dt(15), isOK)
+            crd3.SetData(dt(15), viewOnly)
             crd3.Visibility = Windows.Visibility.Visible
         Else
             crd3.Visibility = Windows.Visibility.Collapsed
         End If
         If lngCard >= 4 Then
-            crd4.SetData(dt(16), isOK)
+            crd4.SetData(dt(16), viewOnly)
             crd4.Visibility = Windows.Visibility.Visible
         Else
             crd4.Visibility = Windows.Visibility.Collapsed
         End If
         If lngCard >= 5 Then
-            crd5.SetData(dt(17), isOK)
+            crd5.SetData(dt(17), viewOnly)
             crd5.Visibility = Windows.Visibility.Visible
         Else
             crd5.Visibility = Windows.Visibility.Collapsed
         End If
         If lngCard >= 6 Then
-            crd6.SetData(dt(18), isOK)
+            crd6.SetData(dt(18), viewOnly)
             crd6.Visibility = Windows.Visibility.Visible
         Else
             crd6.Visibility = Windows.Visibility.Collapsed
@@ -91,7 +91,7 @@ Partial Public Class ctlSelectorMulti
     ''' <summary>
     ''' Negative values mark the buttons: -1 for the first, -2 for the second.
     ''' </summary>
-    Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles btnOK1.Click
+    Private Sub btnOK1_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles btnOK1.Click
         RaiseEvent Click(-1)
     End Sub
     Private Sub btnOK2_Click(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles btnOK2.Click
