@@ -118,8 +118,8 @@ Public Class clsPresets
 					nos(i) = CInt(No(i)).ToString()
 				Next i
 				nos(10) = CInt(Bane).ToString()
-				nos(11) = If(IsColony, 113, 0).ToString()
-				nos(12) = If(IsShelter, 202, 0).ToString()
+				nos(11) = If(IsColony, CInt(clsCard.CardNo.Colony), 0).ToString()
+				nos(12) = If(IsShelter, CInt(clsCard.CardNo.Hovel), 0).ToString()
 				Return Name & vbTab & Join(nos, ",")
 			End Function
 			''' <summary>

@@ -26,7 +26,7 @@ Partial Public Class ctlCardBase
     ''' </summary>
     Public Shared ReadOnly Property CardWidth() As Double
         Get
-            Return 74.0
+            Return (lineSize + lineWidth) * 2
         End Get
     End Property
     Public Sub SetNo(no As Integer, Optional notTooltip As Boolean = False)

@@ -28,7 +28,7 @@ Partial Public Class ctlCardCount
     ''' </summary>
     Public Shared ReadOnly Property CardWidth() As Double
         Get
-            Return 74.0
+            Return (lineSize + lineWidth) * 2
         End Get
     End Property
     Public Property IsViewCount As Windows.Visibility

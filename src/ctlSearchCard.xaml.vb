@@ -230,7 +230,7 @@ Public Class ctlSearchCard
 		For Each b As Primitives.ToggleButton In pnlSamplingType.Children
 			' This type button is shown or hidden together with the fan sets, and ViewData
 			' also skips it while fan cards are hidden.
-			If CInt(b.Tag) = &H4000 Then
+			If CInt(b.Tag) = clsCard.CardType.Permanent Then
 				b.Visibility = If(viewFan, Visibility.Visible, Visibility.Collapsed)
 			End If
 		Next
@@ -308,7 +308,7 @@ Public Class ctlSearchCard
 		'タイプが１つもOFFentryないの場合、すべて表示
 		samentry = False
 		For Each b As Primitives.ToggleButton In pnlSamplingType.Children
-			If _isViewFan = False AndAlso CInt(b.Tag) = &H4000 Then Continue For
+			If _isViewFan = False AndAlso CInt(b.Tag) = clsCard.CardType.Permanent Then Continue For
 			If b.IsChecked = True Then
 				sampling_type = sampling_type Or CType(b.Tag, clsCard.CardType)
 				samentry = True

@@ -43,19 +43,19 @@ Public Class ctlSupplySetting
         dt.SetUseIgnore(If(clsSettings.IsViewImageSettingCard, "1", "0"))
         Me.DataContext = dt
 
-        _pnlCards(2) = pnlBase
-        _pnlCards(3) = pnlIntrigue
-        _pnlCards(4) = pnlSeaside
-        _pnlCards(5) = pnlAlchemy
-        _pnlCards(6) = pnlProsperity
-        _pnlCards(7) = pnlCornucopia
-        _pnlCards(8) = pnlHinterlands
-        _pnlCards(9) = pnlDarkAges
-        _pnlCards(10) = pnlGuilds
-        _pnlCards(11) = pnlPromotion
-        _pnlCards(12) = pnlSalvation
-        _pnlCards(13) = pnlFantasy
-        _pnlCards(14) = pnlEnterPrise
+        _pnlCards(clsCard.CardSets.Base) = pnlBase
+        _pnlCards(clsCard.CardSets.Intrigue) = pnlIntrigue
+        _pnlCards(clsCard.CardSets.Seaside) = pnlSeaside
+        _pnlCards(clsCard.CardSets.Alchemy) = pnlAlchemy
+        _pnlCards(clsCard.CardSets.Prosperity) = pnlProsperity
+        _pnlCards(clsCard.CardSets.Cornucopia) = pnlCornucopia
+        _pnlCards(clsCard.CardSets.Hinterlands) = pnlHinterlands
+        _pnlCards(clsCard.CardSets.DarkAges) = pnlDarkAges
+        _pnlCards(clsCard.CardSets.Guilds) = pnlGuilds
+        _pnlCards(clsCard.CardSets.Promo) = pnlPromotion
+        _pnlCards(clsCard.CardSets.Salvation) = pnlSalvation
+        _pnlCards(clsCard.CardSets.Fantasy) = pnlFantasy
+        _pnlCards(clsCard.CardSets.EnterPrise) = pnlEnterPrise
 
 
         For Each c As clsCard.CardNo In [Enum].GetValues(GetType(clsCard.CardNo))
@@ -74,18 +74,18 @@ Public Class ctlSupplySetting
                 _pnlCards(i).Margin = New Thickness(0, 7, 0, 7)
         Next
 
-        _mmMinMax(2) = mmBase
-        _mmMinMax(3) = mmIntrigue
-        _mmMinMax(4) = mmSeaside
-        _mmMinMax(5) = mmAlchemy
-        _mmMinMax(6) = mmProsperity
-        _mmMinMax(7) = mmCornucopia
-        _mmMinMax(8) = mmHinterlands
-        _mmMinMax(9) = mmDarkAges
-        _mmMinMax(10) = mmGuilds
-        _mmMinMax(12) = mmSalvation
-        _mmMinMax(13) = mmFantasy
-        _mmMinMax(14) = mmEnterPrise
+        _mmMinMax(clsCard.CardSets.Base) = mmBase
+        _mmMinMax(clsCard.CardSets.Intrigue) = mmIntrigue
+        _mmMinMax(clsCard.CardSets.Seaside) = mmSeaside
+        _mmMinMax(clsCard.CardSets.Alchemy) = mmAlchemy
+        _mmMinMax(clsCard.CardSets.Prosperity) = mmProsperity
+        _mmMinMax(clsCard.CardSets.Cornucopia) = mmCornucopia
+        _mmMinMax(clsCard.CardSets.Hinterlands) = mmHinterlands
+        _mmMinMax(clsCard.CardSets.DarkAges) = mmDarkAges
+        _mmMinMax(clsCard.CardSets.Guilds) = mmGuilds
+        _mmMinMax(clsCard.CardSets.Salvation) = mmSalvation
+        _mmMinMax(clsCard.CardSets.Fantasy) = mmFantasy
+        _mmMinMax(clsCard.CardSets.EnterPrise) = mmEnterPrise
 
         For Each ctl As ctlSupplySettingCount In _mmMinMax
             If ctl Is Nothing Then Continue For
