@@ -133,9 +133,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub frmMain_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
-        If pnlPlayerInfo.Visibility = Windows.
-                                          Visibility.
-                                          Visible Then pnlPlayerInfo.Visibility = Visibility.Hidden
+        If pnlPlayerInfo.Visibility = Visibility.Visible Then pnlPlayerInfo.Visibility = Visibility.Hidden
         If _gamePhase = GamePhase.GameEnd Then pnlEnd.Visibility = Visibility.Visible
     End Sub
 
@@ -368,14 +366,14 @@ Partial Public Class frmMain
             Case Else
                 If Not _isBM Then Exit Sub
         End Select
-        SendData(String.Join(vbTab, ("MEGSELE" & vbTab & _selIndex & vbTab & 1.ToString & vbTab & index.ToString).Split(vbTab)))
+        SendData("MEGSELE" & vbTab & _selIndex & vbTab & CInt(SelectPlace.Hands).ToString & vbTab & index.ToString)
     End Sub
 
     Private Sub pnlEndHands_CardClick(index As Integer, button As MouseButton) Handles pnlEndHands.CardClick
         If _playerIndex < 0 Then Exit Sub
         If Not button = MouseButton.Left Then Exit Sub
         If Not _selectNow = SelectPlace.Hands Then Exit Sub
-        SendData(String.Join(vbTab, ("MEGSELE" & vbTab & _selIndex & vbTab & 1.ToString & vbTab & index.ToString).Split(vbTab)))
+        SendData("MEGSELE" & vbTab & _selIndex & vbTab & CInt(SelectPlace.Hands).ToString & vbTab & index.ToString)
     End Sub
 
     Private Sub pnlSupply_Click(obj As ctlCardSupply, button As MouseButton)
@@ -391,7 +389,7 @@ Partial Public Class frmMain
         If idx < 0 Then Exit Sub
         If idx = 21 Then Exit Sub
 
-        SendData(String.Join(vbTab, ("MEGSELE" & vbTab & _selIndex & vbTab & 3.ToString & vbTab & idx.ToString).Split(vbTab)))
+        SendData("MEGSELE" & vbTab & _selIndex & vbTab & CInt(SelectPlace.Supply).ToString & vbTab & idx.ToString)
 
     End Sub
 
@@ -403,7 +401,7 @@ Partial Public Class frmMain
         If idx < 0 Then Exit Sub
         If idx = 21 Then Exit Sub
 
-        SendData(String.Join(vbTab, ("MEGSELE" & vbTab & _selIndex & vbTab & 3.ToString & vbTab & idx.ToString).Split(vbTab)))
+        SendData("MEGSELE" & vbTab & _selIndex & vbTab & CInt(SelectPlace.Supply).ToString & vbTab & idx.ToString)
 
     End Sub
 
@@ -412,7 +410,7 @@ Partial Public Class frmMain
         If Not button = MouseButton.Left Then Exit Sub
         If Not _selectNow = SelectPlace.Play Then Exit Sub
 
-        SendData(String.Join(vbTab, ("MEGSELE" & vbTab & _selIndex & vbTab & 2.ToString & vbTab & index.ToString).Split(vbTab)))
+        SendData("MEGSELE" & vbTab & _selIndex & vbTab & CInt(SelectPlace.Play).ToString & vbTab & index.ToString)
     End Sub
 
     Private Sub cmdNext_Click(sender As Object, e As RoutedEventArgs) Handles cmdNext.Click
@@ -422,7 +420,7 @@ Partial Public Class frmMain
             Case SelectPlace.GameEnd
                 SendData("MEGTESE")
             Case Else
-                SendData(String.Join(vbTab, ("MEGSELE" & vbTab & _selIndex & vbTab & 0.ToString & vbTab & (-1).ToString).Split(vbTab)))
+                SendData("MEGSELE" & vbTab & _selIndex & vbTab & CInt(SelectPlace.None).ToString & vbTab & "-1")
         End Select
     End Sub
 
@@ -432,7 +430,7 @@ Partial Public Class frmMain
         If _selectNow = SelectPlace.None Then Exit Sub
         If Not _allPlay Then Exit Sub
 
-        SendData(String.Join(vbTab, ("MEGSELE" & vbTab & _selIndex & vbTab & 0.ToString & vbTab & (-2).ToString & clsSettings.GetAutoTresure).Split(vbTab)))
+        SendData("MEGSELE" & vbTab & _selIndex & vbTab & CInt(SelectPlace.None).ToString & vbTab & "-2" & clsSettings.GetAutoTresure)
 
     End Sub
 
@@ -469,19 +467,19 @@ Partial Public Class frmMain
     Private Sub selTwo_Click(index As Integer) Handles selTwo.Click
         If _playerIndex < 0 Then Exit Sub
         If Not _selectNow = SelectPlace.Selector Then Exit Sub
-        SendData(String.Join(vbTab, ("MEGSELE" & vbTab & _selIndex & vbTab & 4.ToString & vbTab & index.ToString).Split(vbTab)))
+        SendData("MEGSELE" & vbTab & _selIndex & vbTab & CInt(SelectPlace.Selector).ToString & vbTab & index.ToString)
     End Sub
 
     Private Sub selThree_Click(index As Integer) Handles selThree.Click
         If _playerIndex < 0 Then Exit Sub
         If Not _selectNow = SelectPlace.Selector Then Exit Sub
-        SendData(String.Join(vbTab, ("MEGSELE" & vbTab & _selIndex & vbTab & 4.ToString & vbTab & index.ToString).Split(vbTab)))
+        SendData("MEGSELE" & vbTab & _selIndex & vbTab & CInt(SelectPlace.Selector).ToString & vbTab & index.ToString)
     End Sub
 
     Private Sub selChoice_Click(result As String) Handles selChoice.Click
         If _playerIndex < 0 Then Exit Sub
         If Not _selectNow = SelectPlace.Choice Then Exit Sub
-        SendData(String.Join(vbTab, ("MEGSELE" & vbTab & _selIndex & vbTab & 6.ToString & vbTab & result).Split(vbTab)))
+        SendData("MEGSELE" & vbTab & _selIndex & vbTab & CInt(SelectPlace.Choice).ToString & vbTab & result)
     End Sub
 
     Private Sub pnlSupplySetting_SendData(send As String) Handles pnlSupplySetting.SendData
@@ -504,7 +502,7 @@ Partial Public Class frmMain
     Private Sub selCount_Click(count As Integer) Handles selCount.Click
         If _playerIndex < 0 Then Exit Sub
         If Not _isUseCoinToken AndAlso Not _selectNow = SelectPlace.CountChoice Then Exit Sub
-        SendData(String.Join(vbTab, ("MEGSELE" & vbTab & _selIndex & vbTab & 7.ToString & vbTab & count.ToString).Split(vbTab)))
+        SendData("MEGSELE" & vbTab & _selIndex & vbTab & CInt(SelectPlace.CountChoice).ToString & vbTab & count.ToString)
     End Sub
 
     Private Sub Player_Click(sender As ctlPlayer)
@@ -520,7 +518,7 @@ Partial Public Class frmMain
     Private Sub selCard_Click(no As clsCard.CardNo) Handles selCard.Click
         If _playerIndex < 0 Then Exit Sub
         If Not _selectNow = SelectPlace.CardNo Then Exit Sub
-        SendData(String.Join(vbTab, ("MEGSELE" & vbTab & _selIndex & vbTab & 8.ToString & vbTab & CInt(no).ToString).Split(vbTab)))
+        SendData("MEGSELE" & vbTab & _selIndex & vbTab & CInt(SelectPlace.CardNo).ToString & vbTab & CInt(no).ToString)
     End Sub
 
     Private Sub selCard_RunSearch() Handles selCard.RunSearch
@@ -531,7 +529,7 @@ Partial Public Class frmMain
         If _playerIndex < 0 Then Exit Sub
         Select Case _selectNow
             Case SelectPlace.Cards, SelectPlace.CardsHands
-                SendData(String.Join(vbTab, ("MEGSELE" & vbTab & _selIndex & vbTab & 9.ToString & vbTab & index.ToString).Split(vbTab)))
+                SendData("MEGSELE" & vbTab & _selIndex & vbTab & CInt(SelectPlace.Cards).ToString & vbTab & index.ToString)
             Case Else
         End Select
     End Sub
@@ -635,7 +633,7 @@ Partial Public Class frmMain
             sendNo = _rnd.Next
         Loop Until Not _connectConIdx.Contains(sendNo)
 
-        SendData(String.Join(vbTab, ("MEGSCOCO" & vbTab & sendNo.ToString).Split(vbTab)))
+        SendData("MEGSCOCO" & vbTab & sendNo.ToString)
         If _gameBoardIndex >= 0 Then _connectConIdx.Add(sendNo)
         _timeConnect.Start()
     End Sub
@@ -1040,9 +1038,9 @@ Partial Public Class frmMain
                     _player(CInt(dt(1))).SetInformation(dt)
 
                 Case "MEGAREVA"
-                    SendData(String.Join(vbTab, ("MEGAREVA" & vbTab & dt(1) & vbTab & 0.ToString & vbTab & CInt(clsSettings.RevealValue(CInt(dt(2)))).ToString).Split(vbTab)))
+                    SendData("MEGAREVA" & vbTab & dt(1) & vbTab & "0" & vbTab & CInt(clsSettings.RevealValue(CInt(dt(2)))).ToString)
                 Case "MEGATCOTN"
-                    SendData(String.Join(vbTab, ("MEGAREVA" & vbTab & dt(1) & vbTab & 0.ToString & vbTab & 0.ToString).Split(vbTab)))
+                    SendData("MEGAREVA" & vbTab & dt(1) & vbTab & "0" & vbTab & "0")
 
                 Case "MEGSELE"
                     lblErr.Text = String.Empty
@@ -1133,7 +1131,7 @@ Partial Public Class frmMain
                                         If Not String.IsNullOrEmpty(dt(9)) Then pnlSelect.Background = Brushes.HotPink
                                         If dt.Count >= 11 Then
                                             If Not String.IsNullOrEmpty(dt(10)) Then
-                                                Dim dt2() As String = {"MEGSELE", "", "", "", "", "", "使用するコイントークン", 0.ToString, "残りトークン：" & dt(10), "", " トークンを交換", 1.ToString, dt(10)}
+                                                Dim dt2() As String = {"MEGSELE", "", "", "", "", "", "使用するコイントークン", CInt(clsCard.CardNo.None).ToString, "残りトークン：" & dt(10), "", " トークンを交換", "1", dt(10)}
                                                 selCount.SetData(dt2)
                                                 selCount.Visibility = Windows.Visibility.Visible
                                                 _isUseCoinToken = True
@@ -1372,8 +1370,8 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub ReConnect()
-        Dim ts = _client
-        Dim ts2 = _threadClient
+        Dim oldClient = _client
+        Dim oldThread = _threadClient
         _client = Nothing
         _threadClient = Nothing
 
@@ -1386,14 +1384,14 @@ Partial Public Class frmMain
 
         ' The old connection is closed before the new one opens, so the END its listener reports
         ' is handled while reconnecting and cannot clear the new connection's frames.
-        If ts IsNot Nothing Then
-            ts.Close()
+        If oldClient IsNot Nothing Then
+            oldClient.Close()
         End If
-        ts = Nothing
+        oldClient = Nothing
 
-        If ts2 IsNot Nothing Then
-            ts2.Abort()
-            ts2 = Nothing
+        If oldThread IsNot Nothing Then
+            oldThread.Abort()
+            oldThread = Nothing
         End If
 
         frmMain_Loaded(Nothing, Nothing)
