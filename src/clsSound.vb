@@ -22,7 +22,7 @@ Public Class clsSound
             ' Each type opens Sound\<name>.wav under its own alias, for example Turn (value 1)
             ' becomes "MediaFile1". A file that fails to open leaves the slot empty, and that
             ' sound is then skipped.
-            Dim strCmd As String = "open """ & Environment.CurrentDirectory & "\Sound\" & CType(type, SoundType).ToString & ".wav"" alias " & AliasName & CType(type, Integer).ToString
+            Dim strCmd As String = "open """ & Environment.CurrentDirectory & "\Sound\" & type.ToString & ".wav"" alias " & AliasName & CType(type, Integer).ToString
             Dim openResult As Integer = mciSendString(strCmd, Nothing, 0, Nothing)
             If openResult = 0 Then
                 _aliasName(type) = AliasName & CType(type, Integer).ToString

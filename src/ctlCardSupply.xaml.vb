@@ -80,12 +80,10 @@ Public Class ctlCardSupply
 
     Public Sub SetNo(ByVal no As Integer)
         SetNo(CType(no, clsCard.CardNo))
-out:
     End Sub
     Public Sub SetNo(ByVal no As String)
         ' CType needs a numeric string here.
         SetNo(CType(no, clsCard.CardNo))
-out:
     End Sub
     Public Sub SetNo(ByVal no As clsCard.CardNo)
         If no = clsCard.CardNo.None Then
@@ -151,7 +149,6 @@ out:
         ToolTipService.SetIsEnabled(Me, False)
 
         ctlToolTip.SetCard(tmp, False)
-        tmp = Nothing
     End Sub
     Public Sub SetToolTipListCount(ByVal dt As String(), ByVal start As Integer)
         Dim tmp(dt.Count - start) As String
@@ -163,14 +160,12 @@ out:
         ToolTipService.SetIsEnabled(Me, False)
 
         ctlToolTip.SetCardCount(tmp)
-        tmp = Nothing
     End Sub
 
     Private Sub SetBlackOutVisible()
         Dim v As Visibility = Visibility.Visible
         If Not _isBlackOut Then v = Visibility.Hidden
         pnlBlackOut.Visibility = v
-out:
     End Sub
 
 #Region "Tooltip"

@@ -70,14 +70,10 @@ Partial Public Class ctlCards
 
         ' A number may carry a second part after "|", but only the part before it chooses the card
         ' face.
-        Dim tid As String = String.Empty
         If no.Contains("|") Then
             Dim temps() As String = Split(no, "|")
             no = temps(0)
-            tid = temps(1)
         End If
-
-        Dim isViewCount = Function(search As String) If(no.Contains(search), Windows.Visibility.Visible, Windows.Visibility.Hidden)
 
         Dim nowCount As Integer = _nowCount
 
@@ -147,8 +143,6 @@ Partial Public Class ctlCards
     ''' <summary>複数のカードを設定する</summary>
     ''' <param name="cards">複数のカードのナンバーをカンマで区切ったもの</param>
     Public Sub SetCards(ByVal cards As String)
-
-        Dim isViewCount = Function(dt As String, search As String) If(dt.Contains(search), Windows.Visibility.Visible, Windows.Visibility.Hidden)
 
         If String.IsNullOrEmpty(cards) Then
             ClearCards()
@@ -308,10 +302,8 @@ Partial Public Class ctlCards
         Dim nowDistance As Double = CardCount * WidthCards - oldWidth
         If oldDistance = nowDistance Then Exit Sub
 
-        Dim cardWidth As Double = WidthCards
         If oldDistance < 0 Then
             oldDistance = 0
-            cardWidth = MeWidth - CardCount * cardWidth
         Else
             ' \ divides whole numbers, so the per-gap overlap is whole pixels: an overrun of 53
             ' over 3 gaps gives 17.

@@ -260,10 +260,8 @@ Partial Public Class ctlCardsCount
         Dim nowDistance As Double = CardCount * ctlCardBase.CardWidth - oldWidth
         If oldDistance = nowDistance Then Exit Sub
 
-        Dim cardWidth As Double = ctlCardBase.CardWidth
         If oldDistance < 0 Then
             oldDistance = 0
-            cardWidth = MeWidth - CardCount * cardWidth
         Else
             ' \ keeps the per-gap overlap in whole pixels.
             oldDistance = oldDistance \ (CardCount - 1)

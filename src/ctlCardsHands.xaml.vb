@@ -238,15 +238,12 @@ Partial Public Class ctlCardsHands
         ' Overflow is unchanged when only the height changed.
         If diffold = diff Then Exit Sub
         Dim lastCardSet As Double = diff
-        Dim cardSet As Double
         If lastCardSet < 0 Then
             lastCardSet = 0
-            cardSet = MeWidth - (CardCount * cardWidth)
         Else
             ' Here lastCardSet is the overlap per card. With 5 cards, width 100 and a new width of
             ' 400, it is Int(100/4) = 25.
             lastCardSet = Int(lastCardSet / (CardCount - 1))
-            cardSet = cardWidth
         End If
         Dim ccard As Canvas
         Dim i As Integer

@@ -196,7 +196,7 @@ Public Class ctlCardsPlays
 
         ' Comma-separated "no|choice" entries. Each panel is placed at once, without animation,
         ' where AddCards would have put it.
-        Dim listCard As String() = cards.Split(CChar(","))
+        Dim listCard As String() = cards.Split(","c)
         Dim obj As ctlCardPlay
         Dim splitTemp As String()
         _nowCount = 0
@@ -292,14 +292,11 @@ Public Class ctlCardsPlays
         End If
 
         Dim spaceanime As Double = befaftWidth
-        Dim showWidth As Double
         If spaceanime < 0 Then
             spaceanime = 0
-            showWidth = MeWidth - CardCount * ctlCardBase.CardWidth
         Else
             ' Integer division per gap. Five cards of width 100 in 420 pixels: 80 \ 4 = 20.
             spaceanime = CLng(spaceanime) \ (CardCount - 1)
-            showWidth = ctlCardBase.CardWidth
         End If
 
         Dim index As Integer = 0

@@ -338,7 +338,7 @@ Public Class ctlPlayer
             ' Timeline: fade in over 100 ms, slide from 50 to 105 over 350 ms, hold, then fade out
             ' from 1000 ms to 1100 ms. Completed fires at 1100 ms.
             Case AnimeType.Reveal, AnimeType.RevealHand ' 公開
-                Dim cards = objStack.Cards.Split(CChar(","))
+                Dim cards = objStack.Cards.Split(","c)
                 For i = 0 To cards.Count - 1
                     Dim c As New ctlCardBase
                     c.SetNo(cards(i), True)

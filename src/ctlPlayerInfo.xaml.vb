@@ -105,7 +105,6 @@ Public Class ctlPlayerInfo
     End Sub
 
     Public Sub SetPrevGain(ByVal index As Integer, ByVal gain As String)
-        Dim arr() As String = gain.Split(","c)
         With _gain(index)
             .ClearCards()
             .SetCardsCount(gain)
@@ -114,7 +113,6 @@ Public Class ctlPlayerInfo
 
 
     Public Sub SetDuration(ByVal index As Integer, ByVal gain As String)
-        Dim arr() As String = gain.Split(","c)
         With _duration(index)
             .ClearCards()
             .SetCardsCount(gain)
@@ -127,7 +125,6 @@ Public Class ctlPlayerInfo
     End Sub
 
     Public Sub SetIsland(ByVal index As Integer, ByVal gain As String)
-        Dim arr() As String = gain.Split(","c)
         With _island(index)
             .ClearCards()
             .SetCardsCount(gain)
@@ -137,7 +134,6 @@ Public Class ctlPlayerInfo
     End Sub
 
     Public Sub SetNativeVillage(ByVal index As Integer, ByVal gain As String)
-        Dim arr() As String = gain.Split(","c)
         With _native(index)
             .ClearCards()
             .SetCardsCount(gain)
@@ -147,7 +143,6 @@ Public Class ctlPlayerInfo
     End Sub
 
     Public Sub SetAsideSet(ByVal index As Integer, ByVal gain As String)
-        Dim arr() As String = gain.Split(","c)
         With _aside(index)
             .ClearCards()
             .SetCardsCount(gain)
@@ -157,7 +152,6 @@ Public Class ctlPlayerInfo
     End Sub
 
     Public Sub SetPermanentSet(ByVal index As Integer, ByVal gain As String)
-        Dim arr() As String = gain.Split(","c)
         With _permanent(index)
             .ClearCards()
             .SetCardsCount(gain)

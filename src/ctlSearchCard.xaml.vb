@@ -250,10 +250,10 @@ Public Class ctlSearchCard
 		Dim b As Border = TryCast(sender, Border)
 		If b Is Nothing Then Return
 
-		Dim card As clsCard.CardNo = CType(_bind.Find(Function(ByVal _b As clsCardBind) CInt(_b.CardNo) = CInt(b.Tag)), clsCardBind).CardNo
+		Dim card As clsCard.CardNo = _bind.Find(Function(ByVal _b As clsCardBind) CInt(_b.CardNo) = CInt(b.Tag)).CardNo
 		' Heading rows carry CardNo None and report ToolTipVisible False, so a click on a
 		' heading raises nothing.
-		If CType(_bind.Find(Function(ByVal _b As clsCardBind) CInt(_b.CardNo) = CInt(b.Tag)), clsCardBind).ToolTipVisible = False Then Return
+		If _bind.Find(Function(ByVal _b As clsCardBind) CInt(_b.CardNo) = CInt(b.Tag)).ToolTipVisible = False Then Return
 		RaiseEvent Click(card)
 
 	End Sub

@@ -213,11 +213,10 @@ Public Class ctlSupplySetting
     End Sub
 
     Private Sub mm_Click(sender As ctlSupplySettingCount, dt As String)
-        Dim idx As Integer, strTmp As String
+        Dim idx As Integer
         ' The index of the sender in _mmMinMax is the set number.
         idx = Array.IndexOf(_mmMinMax, sender)
-        strTmp = "S" & vbTab & idx.ToString & vbTab & dt
-        RaiseEvent SendData(strTmp)
+        RaiseEvent SendData("S" & vbTab & idx.ToString & vbTab & dt)
     End Sub
 
     Private Sub Timer_Tick(sender As Object, e As EventArgs)
@@ -226,8 +225,8 @@ Public Class ctlSupplySetting
 
         ' Before the server's data no bane is selected, which is sent as the random item's None.
         Dim cbo As ComboBoxItem = CType(cboBane.SelectedItem, ComboBoxItem)
-        Dim dt() As String = {"P", CType(cboColony.SelectedIndex, Integer).ToString, CType(cboPotionCost.SelectedIndex, Integer).ToString _
-                              , CType(If(cbo Is Nothing, clsCard.CardNo.None, cbo.Tag), Integer).ToString, CType(cboShelter.SelectedIndex, Integer).ToString}
+        Dim dt() As String = {"P", cboColony.SelectedIndex.ToString, cboPotionCost.SelectedIndex.ToString _
+                              , CType(If(cbo Is Nothing, clsCard.CardNo.None, cbo.Tag), Integer).ToString, cboShelter.SelectedIndex.ToString}
         RaiseEvent SendData(Join(dt, vbTab))
     End Sub
 

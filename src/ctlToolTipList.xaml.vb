@@ -86,7 +86,6 @@ Partial Public Class ctlToolTipList
 
     'マウス離し
     Private Sub ctlToolTipList_MouseLeave(ByVal sender As Object, ByVal e As System.Windows.Input.MouseEventArgs) Handles Me.MouseLeave
-        Dim ps As Point = e.GetPosition(Me)
         ' Leaving is reported only when the pointer is over neither this list nor any card whose
         ' IsOnMouse is set.
         If Me.IsMouseOver = False AndAlso Not _card.Exists(Function(c) c.IsOnMouse) Then
