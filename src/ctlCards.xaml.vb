@@ -159,30 +159,30 @@ Partial Public Class ctlCards
                 widths /= tmps.Count - 1
             End If
             For i As Integer = 0 To tmps.Count - 1
-                Dim carda As ctlCardBase
-                Dim cans As Canvas
+                Dim card As ctlCardBase
+                Dim cvs As Canvas
 
                 If i < pnlCards.Children.Count Then
-                    cans = TryCast(pnlCards.Children(i), System.Windows.Controls.Canvas)
-                    carda = TryCast(cans.Children(0), ctlCardBase)
+                    cvs = TryCast(pnlCards.Children(i), System.Windows.Controls.Canvas)
+                    card = TryCast(cvs.Children(0), ctlCardBase)
                 Else
-                    cans = New System.Windows.Controls.Canvas
-                    carda = New ctlCardBase
-                    AddHandler carda.Click, AddressOf Card_Click
-                    cans.Children.Add(carda)
-                    pnlCards.Children.Add(cans)
+                    cvs = New System.Windows.Controls.Canvas
+                    card = New ctlCardBase
+                    AddHandler card.Click, AddressOf Card_Click
+                    cvs.Children.Add(card)
+                    pnlCards.Children.Add(cvs)
                 End If
 
                 ' An animation left by AddCards or RemoveCard would outrank the local margin.
-                cans.BeginAnimation(FrameworkElement.MarginProperty, Nothing)
-                cans.Margin = New Windows.Thickness((WidthCards - widths) * i, 0, 0, 0)
+                cvs.BeginAnimation(FrameworkElement.MarginProperty, Nothing)
+                cvs.Margin = New Windows.Thickness((WidthCards - widths) * i, 0, 0, 0)
 
                 Dim tmp2() As String = Split(tmps(i), "|")
-                With carda
+                With card
                     .SetNo(ctlCardsHands.Val(tmp2(0)), False)
                 End With
 
-                cans.Visibility = Windows.Visibility.Visible
+                cvs.Visibility = Windows.Visibility.Visible
             Next
 
             'その他の余計なカード
@@ -331,9 +331,9 @@ Partial Public Class ctlCards
         ' number ends as the clicked card's child index, and a click on a hidden canvas is
         ' ignored. Visible cards come first, so this index is the one RemoveCard takes.
         Dim number As Integer = 0
-        For Each cans As Canvas In pnlCards.Children
-            If cans.Children(0) Is obj Then
-                If cans.IsVisible Then
+        For Each cvs As Canvas In pnlCards.Children
+            If cvs.Children(0) Is obj Then
+                If cvs.IsVisible Then
                     Exit For
                 Else
                     Exit Sub

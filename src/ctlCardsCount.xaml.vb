@@ -15,7 +15,7 @@ Partial Public Class ctlCardsCount
 #Region "依存関係プロパティ"
 
     ''' <summary>アニメーション時にスルスルとするかどうか，Falseで使用</summary>
-    Private Shared ReadOnly AnimeProperty As DependencyProperty = _
+    Private Shared ReadOnly IsItiranProperty As DependencyProperty = _
         DependencyProperty.Register("IsItiran", _
         GetType(Boolean), GetType(ctlCardsCount), _
         New FrameworkPropertyMetadata(False))
@@ -23,10 +23,10 @@ Partial Public Class ctlCardsCount
     ''' <summary>アニメーション時にスルスルとするかどうか，Falseで使用</summary>
     Public Property IsItiran() As Boolean
         Get
-            Return CBool(GetValue(AnimeProperty))
+            Return CBool(GetValue(IsItiranProperty))
         End Get
         Set(ByVal value As Boolean)
-            SetValue(AnimeProperty, value)
+            SetValue(IsItiranProperty, value)
         End Set
     End Property
 
@@ -66,29 +66,29 @@ Partial Public Class ctlCardsCount
                 ' Each entry reads number*count. An entry without "*" makes tmp2(1) throw, and
                 ' CInt throws on a count that is not a number.
                 Dim tmp2() As String = tmp.Split("*"c)
-                Dim pca As Canvas = Nothing
+                Dim cvs As Canvas = Nothing
                 If pnlCards.Children.Count > i Then
                     ' With IsItiran the children run from the last entry to the first, so entry i
                     ' takes the child that far from the end of those kept.
-                    pca = TryCast(pnlCards.Children(If(Me.IsItiran, Math.Min(tmps.Count, pnlCards.Children.Count) - 1 - i, i)), Canvas)
+                    cvs = TryCast(pnlCards.Children(If(Me.IsItiran, Math.Min(tmps.Count, pnlCards.Children.Count) - 1 - i, i)), Canvas)
                 Else
                     ' A new canvas starts one card width past the ones already present.
-                    pca = New Canvas With {.Margin = New System.Windows.Thickness(pnlCards.Children.Count * ctlCardBase.CardWidth, 0, 0, 0)}
-                    pca.Children.Add(New ctlCardCount)
+                    cvs = New Canvas With {.Margin = New System.Windows.Thickness(pnlCards.Children.Count * ctlCardBase.CardWidth, 0, 0, 0)}
+                    cvs.Children.Add(New ctlCardCount)
                     ' With IsItiran each new canvas is inserted at the front, so later entries
                     ' take lower child indices.
                     If Me.IsItiran Then
-                        pnlCards.Children.Insert(0, pca)
+                        pnlCards.Children.Insert(0, cvs)
                     Else
-                        pnlCards.Children.Add(pca)
+                        pnlCards.Children.Add(cvs)
                     End If
                 End If
-                Dim cdt As ctlCardCount = TryCast(pca.Children(0), ctlCardCount)
+                Dim card As ctlCardCount = TryCast(cvs.Children(0), ctlCardCount)
                 ' Val here is this class's Shared Val, which returns an Integer.
-                cdt.SetNo(Val(tmp2(0)), False)
-                cdt.SetCount(CInt(tmp2(1)))
-                cdt.IsViewCount = System.Windows.Visibility.Visible
-                pca.Visibility = Windows.Visibility.Visible
+                card.SetNo(Val(tmp2(0)), False)
+                card.SetCount(CInt(tmp2(1)))
+                card.IsViewCount = System.Windows.Visibility.Visible
+                cvs.Visibility = Windows.Visibility.Visible
                 _nowCount += 1
             Next
 

@@ -15,14 +15,14 @@ Partial Public Class ctlCardsHands
     ''' Backs IsItiran. When it is true, a resize sets margins at once in reverse order instead of
     ''' animating.
     ''' </summary>
-    Private Shared ReadOnly AnimeProperty As DependencyProperty = DependencyProperty.Register("IsItiran", GetType(Boolean), GetType(ctlCardsHands), New FrameworkPropertyMetadata(False))
+    Private Shared ReadOnly IsItiranProperty As DependencyProperty = DependencyProperty.Register("IsItiran", GetType(Boolean), GetType(ctlCardsHands), New FrameworkPropertyMetadata(False))
 
     Public Property IsItiran As Boolean
         Set(ByVal value As Boolean)
-            SetValue(AnimeProperty, value)
+            SetValue(IsItiranProperty, value)
         End Set
         Get
-            Return GetValue(AnimeProperty)
+            Return GetValue(IsItiranProperty)
         End Get
     End Property
     ''' <summary>

@@ -26,7 +26,7 @@ Public Class ctlCardsPlays
     ''' Backing field for IsItiran. When that is True, a resize sets card margins directly instead
     ''' of animating them.
     ''' </summary>
-    Private Shared ReadOnly AnimeProperty As DependencyProperty = DependencyProperty.Register("IsItiran", GetType(Boolean), GetType(ctlCardsPlays), New FrameworkPropertyMetadata(False))
+    Private Shared ReadOnly IsItiranProperty As DependencyProperty = DependencyProperty.Register("IsItiran", GetType(Boolean), GetType(ctlCardsPlays), New FrameworkPropertyMetadata(False))
 
 #End Region
 
@@ -34,10 +34,10 @@ Public Class ctlCardsPlays
 
     Public Property IsItiran() As Boolean
         Get
-            Return CBool(GetValue(ctlCardsPlays.AnimeProperty))
+            Return CBool(GetValue(ctlCardsPlays.IsItiranProperty))
         End Get
         Set(ByVal value As Boolean)
-            SetValue(ctlCardsPlays.AnimeProperty, value)
+            SetValue(ctlCardsPlays.IsItiranProperty, value)
         End Set
     End Property
 

@@ -24,11 +24,11 @@ Public Class ctlChoice
   End Sub
 
   Public Sub SetData(dt() As String)
-    Const Index_Index = 7
+    Const FirstIndex = 7
 
     ' dt(7) is the pick count, dt(8) the title, and choices start at dt(9); for example, 13
     ' entries give 4 choices.
-    Dim choiceCount As Integer = dt.Count - Index_Index - 2
+    Dim choiceCount As Integer = dt.Count - FirstIndex - 2
     If choiceCount <= 3 Then
       pnlChoice.Columns = 1
       pnlChoice.Rows = choiceCount
@@ -46,20 +46,20 @@ Public Class ctlChoice
           _tgl(i).Width = 75
         End If
 
-        _tgl(i).Content = dt(i + Index_Index + 2)
+        _tgl(i).Content = dt(i + FirstIndex + 2)
         _tgl(i).Visibility = Windows.Visibility.Visible
       Else
         _tgl(i).Visibility = Windows.Visibility.Collapsed
       End If
     Next
 
-    _select = CInt(dt(Index_Index))
+    _select = CInt(dt(FirstIndex))
     ' A pick count of 1 sends on the first click, with no OK button.
     btnOK.Visibility = If(_select = 1, Windows.Visibility.Hidden, Windows.Visibility.Visible)
     ' Only a negative pick count enables OK before any toggle is clicked.
     btnOK.IsEnabled = (_select < 0)
 
-    txtTitle.Text = dt(Index_Index + 1)
+    txtTitle.Text = dt(FirstIndex + 1)
   End Sub
 
   Private Sub tgl_Checked(sender As Object, e As Windows.RoutedEventArgs)

@@ -5,16 +5,16 @@ Public Class ctlChoiceCount
   Public Sub SetData(dt() As String)
     ' dt(6) is the title, dt(7) the card number, the next three are labels, and dt(11) and dt(12)
     ' are max and min.
-    Const Index_Index = 6
+    Const FirstIndex = 6
 
-    txtTitle.Text = dt(Index_Index)
-    imgCard.Source = clsCard.CardImage(CType(dt(Index_Index + 1), clsCard.CardNo))
-    txtUpper.Text = dt(Index_Index + 2)
-    txtLowerLeft.Text = dt(Index_Index + 3)
-    txtLowerRight.Text = dt(Index_Index + 4)
+    txtTitle.Text = dt(FirstIndex)
+    imgCard.Source = clsCard.CardImage(CType(dt(FirstIndex + 1), clsCard.CardNo))
+    txtUpper.Text = dt(FirstIndex + 2)
+    txtLowerLeft.Text = dt(FirstIndex + 3)
+    txtLowerRight.Text = dt(FirstIndex + 4)
 
-    Dim max As Integer = CInt(dt(Index_Index + 5))
-    Dim min As Integer = CInt(dt(Index_Index + 6))
+    Dim max As Integer = CInt(dt(FirstIndex + 5))
+    Dim min As Integer = CInt(dt(FirstIndex + 6))
 
     With cboCount.Items
       .Clear()

@@ -124,18 +124,18 @@ Public Class ctlPlayer
     Public Sub SetPlayerInfo(ByVal dt() As String)
         ' A negative value hides the token icon and blanks its text. Val returns 0 for non-numeric
         ' text, so such text stays visible.
-        Dim IfView = Function(ByVal value As String) If(Val(value) >= 0, Windows.Visibility.Visible, Windows.Visibility.Hidden)
-        Dim IfVal1 = Function(ByVal value As String) If(Val(value) >= 0, value, String.Empty)
+        Dim tokenVisibility = Function(ByVal value As String) If(Val(value) >= 0, Windows.Visibility.Visible, Windows.Visibility.Hidden)
+        Dim tokenText = Function(ByVal value As String) If(Val(value) >= 0, value, String.Empty)
         ' dt must hold at least 11 entries; indices 2 to 10 are read and 0 and 1 are ignored here.
         lblHand.Text = dt(2)
         lblDeck.Text = dt(3)
         lblDiscard.Text = dt(4)
-        lblPShip.Text = IfVal1(dt(5))
-        imgPShip.Visibility = IfView(dt(5))
-        lblVP.Text = IfVal1(dt(6))
-        imgVPToken.Visibility = IfView(dt(6))
-        lblCoin.Text = IfVal1(dt(7))
-        imgCoinToken.Visibility = IfView(dt(7))
+        lblPShip.Text = tokenText(dt(5))
+        imgPShip.Visibility = tokenVisibility(dt(5))
+        lblVP.Text = tokenText(dt(6))
+        imgVPToken.Visibility = tokenVisibility(dt(6))
+        lblCoin.Text = tokenText(dt(7))
+        imgCoinToken.Visibility = tokenVisibility(dt(7))
 
         _tool.SetToken(CInt(Val(dt(8))), CInt(Val(dt(9))))
 
@@ -297,30 +297,30 @@ Public Class ctlPlayer
                 cardAnime.BeginAnimation(Canvas.LeftProperty, animation)
                 clsSound.SoundStart(clsSound.SoundType.Draw)
             Case AnimeType.Trash ' 廃棄
-                Dim _storyAni As New Storyboard
-                With _storyAni
+                Dim storyAni As New Storyboard
+                With storyAni
                     Dim aniTop As New DoubleAnimation(10, -40, New Duration(TimeSpan.FromMilliseconds(400))) With {.FillBehavior = Windows.Media.Animation.FillBehavior.Stop, .AccelerationRatio = 0.7}
                     Storyboard.SetTargetProperty(aniTop, New PropertyPath(Canvas.TopProperty))
-                    _storyAni.Children.Add(aniTop)
+                    storyAni.Children.Add(aniTop)
 
                     Dim aniLeft As New DoubleAnimation(0, Me.ActualWidth / 2, New Duration(TimeSpan.FromMilliseconds(400))) With {.FillBehavior = Windows.Media.Animation.FillBehavior.Stop, .AccelerationRatio = 0.7}
                     Storyboard.SetTargetProperty(aniLeft, New PropertyPath(Canvas.LeftProperty))
-                    _storyAni.Children.Add(aniLeft)
+                    storyAni.Children.Add(aniLeft)
 
                     ' This holds opacity at 1 for the first 300 ms, then animation2 fades it out
                     ' over the last 100 ms. All children end at 400 ms, so Completed fires once.
                     Dim aniOpa As New DoubleAnimation(1, 1, New Duration(TimeSpan.FromMilliseconds(300))) With {.FillBehavior = Windows.Media.Animation.FillBehavior.Stop}
                     Storyboard.SetTargetProperty(aniOpa, New PropertyPath(OpacityProperty))
-                    _storyAni.Children.Add(aniOpa)
+                    storyAni.Children.Add(aniOpa)
 
                     Dim animation2 As New DoubleAnimation(1, 0, New Duration(TimeSpan.FromMilliseconds(100))) With {.FillBehavior = Windows.Media.Animation.FillBehavior.Stop, .AccelerationRatio = 0.5, .BeginTime = TimeSpan.FromMilliseconds(300)}
                     Storyboard.SetTargetProperty(animation2, New PropertyPath(OpacityProperty))
-                    _storyAni.Children.Add(animation2)
+                    storyAni.Children.Add(animation2)
 
                     AddHandler .Completed, AddressOf Anime_Complete
                     ' Without a target name, the animations apply to cardAnime. FillBehavior Stop
                     ' returns Top, Left and Opacity to their base values afterwards.
-                    cardAnime.BeginStoryboard(_storyAni)
+                    cardAnime.BeginStoryboard(storyAni)
                 End With
                 clsSound.SoundStart(clsSound.SoundType.Trash)
             Case AnimeType.Draw ' ドロー

@@ -277,7 +277,7 @@ Public Class ctlSearchCard
 	End Sub
 
 	Private Sub ViewData()
-		Dim samentry As Boolean = False
+		Dim anyChecked As Boolean = False
 		' Indexed by the set's integer value, so every set value must stay below the element
 		' count, which is the enum count plus one.
 		Dim sampling_set(CInt([Enum].GetValues(GetType(clsCard.CardSets)).Length)) As Boolean
@@ -288,7 +288,7 @@ Public Class ctlSearchCard
 		Dim sampling_coin(11) As Boolean
 		Dim sampling_potion(1) As Boolean
 
-		'セットが１枚もOFFentryの場合、すべて表示
+		'セットが１つも選ばれていない場合、すべて表示
 		For Each b As Primitives.ToggleButton In pnlSamplingSet.Children
 			' A checked set button that is hidden does not count as a selection. If only
 			' hidden sets were checked, every set passes here, and fan cards are then removed
@@ -296,52 +296,52 @@ Public Class ctlSearchCard
 			If _isViewFan = False AndAlso clsCard.IsFanExpantion(CType(b.Tag, clsCard.CardSets)) = True Then Continue For
 			If b.IsChecked = True Then
 				sampling_set(CInt(b.Tag)) = True
-				samentry = True
+				anyChecked = True
 			End If
 		Next
-		If samentry = False Then
+		If anyChecked = False Then
 			For i As Integer = 0 To sampling_set.Count - 1
 				sampling_set(i) = True
 			Next
 		End If
 
-		'タイプが１つもOFFentryないの場合、すべて表示
-		samentry = False
+		'タイプが１つも選ばれていない場合、すべて表示
+		anyChecked = False
 		For Each b As Primitives.ToggleButton In pnlSamplingType.Children
 			If _isViewFan = False AndAlso CInt(b.Tag) = clsCard.CardType.Permanent Then Continue For
 			If b.IsChecked = True Then
 				sampling_type = sampling_type Or CType(b.Tag, clsCard.CardType)
-				samentry = True
+				anyChecked = True
 			End If
 		Next
-		If samentry = False Then
+		If anyChecked = False Then
 			' With all bits set, every card with a nonzero type passes the type test.
 			sampling_type = -1
 		End If
 
-		'硬貨が１つもOFFentryないの場合、すべて表示
-		samentry = False
+		'硬貨が１つも選ばれていない場合、すべて表示
+		anyChecked = False
 		For Each b As Primitives.ToggleButton In pnlSamplingCoin.Children
 			If b.IsChecked = True Then
 				sampling_coin(CInt(b.Tag)) = True
-				samentry = True
+				anyChecked = True
 			End If
 		Next
-		If samentry = False Then
+		If anyChecked = False Then
 			For i As Integer = 0 To sampling_coin.Count - 1
 				sampling_coin(i) = True
 			Next
 		End If
 
-		'ポーションが１つもOFFentryないの場合、すべて表示
-		samentry = False
+		'ポーションが１つも選ばれていない場合、すべて表示
+		anyChecked = False
 		For Each b As Primitives.ToggleButton In pnlSamplingPotion.Children
 			If b.IsChecked = True Then
 				sampling_potion(CInt(b.Tag)) = True
-				samentry = True
+				anyChecked = True
 			End If
 		Next
-		If samentry = False Then
+		If anyChecked = False Then
 			For i As Integer = 0 To sampling_potion.Count - 1
 				sampling_potion(i) = True
 			Next

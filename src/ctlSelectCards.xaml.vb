@@ -27,7 +27,7 @@ Partial Public Class ctlSelectCards
   Private Sub btnAll_Click(sender As Object, e As System.Windows.RoutedEventArgs)
     RaiseEvent Click(-1)
   End Sub
-  Private Sub card_CardClick(index As Integer, button As MouseButton) Handles pnlCards.CardClick
+  Private Sub pnlCards_CardClick(index As Integer, button As MouseButton) Handles pnlCards.CardClick
     ' Only left clicks pick a card; other buttons are ignored.
     If button <> MouseButton.Left Then Exit Sub
     RaiseEvent Click(index)

@@ -13,7 +13,7 @@ Partial Public Class ctlSelectorMulti
         Dim viewOnly As Boolean = (dt(5) = "5")
         ' The first 13 entries are fixed fields; 16 entries give 3 cards, and entries past the
         ' sixth card are ignored.
-        Dim lngCard As Integer = dt.Count - 8 - 5
+        Dim cardCount As Integer = dt.Count - 8 - 5
 
         txtTitle.Text = dt(10)
 
@@ -28,37 +28,37 @@ Partial Public Class ctlSelectorMulti
             pnlOK2.Visibility = If(String.IsNullOrEmpty(dt(12)), Windows.Visibility.Collapsed, Windows.Visibility.Visible)
         End If
 
-        If lngCard >= 1 Then
+        If cardCount >= 1 Then
             crd1.SetData(dt(13), viewOnly)
             crd1.Visibility = Windows.Visibility.Visible
         Else
             crd1.Visibility = Windows.Visibility.Collapsed
         End If
-        If lngCard >= 2 Then
+        If cardCount >= 2 Then
             crd2.SetData(dt(14), viewOnly)
             crd2.Visibility = Windows.Visibility.Visible
         Else
             crd2.Visibility = Windows.Visibility.Collapsed
         End If
-        If lngCard >= 3 Then
+        If cardCount >= 3 Then
             crd3.SetData(dt(15), viewOnly)
             crd3.Visibility = Windows.Visibility.Visible
         Else
             crd3.Visibility = Windows.Visibility.Collapsed
         End If
-        If lngCard >= 4 Then
+        If cardCount >= 4 Then
             crd4.SetData(dt(16), viewOnly)
             crd4.Visibility = Windows.Visibility.Visible
         Else
             crd4.Visibility = Windows.Visibility.Collapsed
         End If
-        If lngCard >= 5 Then
+        If cardCount >= 5 Then
             crd5.SetData(dt(17), viewOnly)
             crd5.Visibility = Windows.Visibility.Visible
         Else
             crd5.Visibility = Windows.Visibility.Collapsed
         End If
-        If lngCard >= 6 Then
+        If cardCount >= 6 Then
             crd6.SetData(dt(18), viewOnly)
             crd6.Visibility = Windows.Visibility.Visible
         Else

@@ -24,7 +24,7 @@ Public Class ctlSupplySetting
     ''' </summary>
     Private _time As New DispatcherTimer With {.IsEnabled = False, .Interval = New TimeSpan(2000000)}
 
-    Private _c As ContextMenu
+    Private _menu As ContextMenu
 
 
     Public Sub New()
@@ -162,20 +162,20 @@ Public Class ctlSupplySetting
         ' Messages with 9 or fewer fields update only the options above.
         If dt.Count <= 9 Then Exit Sub
 
-        Dim m1() As String = dt(8).Split(",")
-        Dim ip() As String = dt(9).Split(",")
+        Dim minMax() As String = dt(8).Split(",")
+        Dim flags() As String = dt(9).Split(",")
 
         ' Position i in the list is the set number, matching _mmMinMax.
-        For i As Integer = 0 To m1.Count - 1
+        For i As Integer = 0 To minMax.Count - 1
             If _mmMinMax(i) Is Nothing Then Continue For
 
-            _mmMinMax(i).SetData(m1(i))
+            _mmMinMax(i).SetData(minMax(i))
         Next
 
-        For Each id As List(Of clsCardBind) In _lstCards
-            For Each dr As clsCardBind In id
-                ' ip is indexed by the card number's integer value.
-                dr.SetUseIgnore(ip(dr.CardNo))
+        For Each cards As List(Of clsCardBind) In _lstCards
+            For Each card As clsCardBind In cards
+                ' flags is indexed by the card number's integer value.
+                card.SetUseIgnore(flags(card.CardNo))
             Next
         Next
 
@@ -249,15 +249,15 @@ Public Class ctlSupplySetting
 
         Dim c As clsCard.CardNo = CType(br.Tag, clsCard.CardNo)
 
-        ' A new menu is built on each right-click. _c keeps it so Menu_Click can close it.
-        _c = New ContextMenu
-        With _c
+        ' A new menu is built on each right-click. _menu keeps it so Menu_Click can close it.
+        _menu = New ContextMenu
+        With _menu
             ' Tag is the set number followed by "ON" or "OFF". Menu_Click reads both parts back
             ' from it.
-            _c.Items.Add(New MenuItem With {.Header = "すべて解除", .Tag = CType(clsCard.Sets(c), Integer).ToString & "ON"})
-            AddHandler CType(_c.Items(0), MenuItem).Click, AddressOf Menu_Click
-            _c.Items.Add(New MenuItem With {.Header = "すべて除外", .Tag = CType(clsCard.Sets(c), Integer).ToString & "OFF"})
-            AddHandler CType(_c.Items(1), MenuItem).Click, AddressOf Menu_Click
+            _menu.Items.Add(New MenuItem With {.Header = "すべて解除", .Tag = CType(clsCard.Sets(c), Integer).ToString & "ON"})
+            AddHandler CType(_menu.Items(0), MenuItem).Click, AddressOf Menu_Click
+            _menu.Items.Add(New MenuItem With {.Header = "すべて除外", .Tag = CType(clsCard.Sets(c), Integer).ToString & "OFF"})
+            AddHandler CType(_menu.Items(1), MenuItem).Click, AddressOf Menu_Click
             .IsOpen = True
         End With
 
@@ -269,7 +269,7 @@ Public Class ctlSupplySetting
         Dim dt As String = CType(mi.Tag, String)
 
         RaiseEvent SendData("A" & vbTab & ctlCardsHands.Val(dt).ToString & vbTab & If(InStr(dt, "ON") > 0, "ON", "OFF"))
-        _c.IsOpen = False
+        _menu.IsOpen = False
     End Sub
 
 
