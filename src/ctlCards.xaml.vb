@@ -296,25 +296,25 @@ Partial Public Class ctlCards
         'カード同志の間隔
         Dim oldWidth As Double = e.PreviousSize.Width
         Dim nowWidth As Double = e.NewSize.Width
-        ' oldDistance is the overrun at the new width and nowDistance the overrun at the previous
+        ' nowDistance is the overrun at the new width and oldDistance the overrun at the previous
         ' width. They match only when the width is unchanged.
-        Dim oldDistance As Double = CardCount * WidthCards - nowWidth
-        Dim nowDistance As Double = CardCount * WidthCards - oldWidth
-        If oldDistance = nowDistance Then Exit Sub
+        Dim nowDistance As Double = CardCount * WidthCards - nowWidth
+        Dim oldDistance As Double = CardCount * WidthCards - oldWidth
+        If nowDistance = oldDistance Then Exit Sub
 
-        If oldDistance < 0 Then
-            oldDistance = 0
+        If nowDistance < 0 Then
+            nowDistance = 0
         Else
             ' \ divides whole numbers, so the per-gap overlap is whole pixels: an overrun of 53
             ' over 3 gaps gives 17.
-            oldDistance = oldDistance \ (CardCount - 1)
+            nowDistance = nowDistance \ (CardCount - 1)
         End If
 
         For Each cvs As Canvas In pnlCards.Children
             'サイズの大きいアニメーションを使用してカードを敷き詰める
             If count > 0 Then
                 Dim duratime As Duration = New Duration(TimeSpan.FromMilliseconds(300))
-                Dim perAnime As ThicknessAnimation = New ThicknessAnimation(New System.Windows.Thickness(count * WidthCards - count * oldDistance, 0, 0, 0), duratime) With {.DecelerationRatio = 1}
+                Dim perAnime As ThicknessAnimation = New ThicknessAnimation(New System.Windows.Thickness(count * WidthCards - count * nowDistance, 0, 0, 0), duratime) With {.DecelerationRatio = 1}
                 cvs.BeginAnimation(FrameworkElement.MarginProperty, perAnime, HandoffBehavior.SnapshotAndReplace)
             End If
 

@@ -254,17 +254,17 @@ Partial Public Class ctlCardsCount
         'カード同志の間隔
         Dim oldWidth As Double = e.PreviousSize.Width
         Dim nowWidth As Double = e.NewSize.Width
-        ' As in ctlCards, oldDistance belongs to the new width and nowDistance to the previous
+        ' As in ctlCards, nowDistance belongs to the new width and oldDistance to the previous
         ' one, so equal values mean no change.
-        Dim oldDistance As Double = CardCount * ctlCardBase.CardWidth - nowWidth
-        Dim nowDistance As Double = CardCount * ctlCardBase.CardWidth - oldWidth
-        If oldDistance = nowDistance Then Exit Sub
+        Dim nowDistance As Double = CardCount * ctlCardBase.CardWidth - nowWidth
+        Dim oldDistance As Double = CardCount * ctlCardBase.CardWidth - oldWidth
+        If nowDistance = oldDistance Then Exit Sub
 
-        If oldDistance < 0 Then
-            oldDistance = 0
+        If nowDistance < 0 Then
+            nowDistance = 0
         Else
             ' \ keeps the per-gap overlap in whole pixels.
-            oldDistance = oldDistance \ (CardCount - 1)
+            nowDistance = nowDistance \ (CardCount - 1)
         End If
 
         ' Without IsItiran the cards slide into place left to right. With it the margins are set
@@ -274,7 +274,7 @@ Partial Public Class ctlCardsCount
                 'サイズの大きいアニメーションを使用してカードを敷き詰める
                 If count > 0 Then
                     Dim duratime As Duration = New Duration(TimeSpan.FromMilliseconds(300))
-                    Dim perAnime As ThicknessAnimation = New ThicknessAnimation(New System.Windows.Thickness(count * ctlCardBase.CardWidth - count * oldDistance, 0, 0, 0), duratime) With {.DecelerationRatio = 1}
+                    Dim perAnime As ThicknessAnimation = New ThicknessAnimation(New System.Windows.Thickness(count * ctlCardBase.CardWidth - count * nowDistance, 0, 0, 0), duratime) With {.DecelerationRatio = 1}
                     cvs.BeginAnimation(FrameworkElement.MarginProperty, perAnime, HandoffBehavior.SnapshotAndReplace)
                 End If
 
@@ -283,7 +283,7 @@ Partial Public Class ctlCardsCount
         Else
             For Each cvs As Canvas In pnlCards.Children
                 If count < CardCount - 1 Then
-                    cvs.Margin = New System.Windows.Thickness((CardCount - count - 1) * ctlCardBase.CardWidth - ((CardCount - count - 1) * oldDistance), 0, 0, 0)
+                    cvs.Margin = New System.Windows.Thickness((CardCount - count - 1) * ctlCardBase.CardWidth - ((CardCount - count - 1) * nowDistance), 0, 0, 0)
                 End If
                 count += 1
             Next

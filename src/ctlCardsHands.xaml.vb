@@ -61,17 +61,17 @@ Partial Public Class ctlCardsHands
         ' This is the overflow once the new card is added. With cardWidth 100, MeWidth 399 and 4
         ' cards already shown, it is 5*100-399 = 101, so each card overlaps by Int(101/4) = 25 and
         ' sits at 75*i.
-        Dim CardSet As Double = (card_pos + 1) * cardWidth - MeWidth
-        Dim lastCardSet As Double
+        Dim overlap As Double = (card_pos + 1) * cardWidth - MeWidth
+        Dim showWidth As Double
         ' The first card has no gap to share an overflow, so it never overlaps.
-        If CardSet < 0 OrElse card_pos = 0 Then
-            CardSet = 0
+        If overlap < 0 OrElse card_pos = 0 Then
+            overlap = 0
             ' This is the free space right of the new slot, used only for the slide time. With 2
             ' cards it is 399-200 = 199, giving 199*0.7+200 = 339 ms.
-            lastCardSet = MeWidth - (card_pos * cardWidth)
+            showWidth = MeWidth - (card_pos * cardWidth)
         Else
-            CardSet = Int(CardSet / card_pos)
-            lastCardSet = cardWidth
+            overlap = Int(overlap / card_pos)
+            showWidth = cardWidth
         End If
 
         Dim card As ctlCardBase
@@ -92,13 +92,13 @@ Partial Public Class ctlCardsHands
         _nowCount += 1
         ' Only an overflowing hand needs the visible cards packed closer. Each card's time grows
         ' with its distance, at 0.6 ms per pixel plus 300 ms.
-        If CardSet > 0 Then
+        If overlap > 0 Then
             Dim cards As Integer
             For Each moveCard As Canvas In pnlCards.Children
                 If moveCard.Visibility = Visibility.Visible Then
-                    Dim hei As Double = (cards * cardWidth - CardSet * cards)
-                    Dim time1 As New Duration(TimeSpan.FromMilliseconds(Math.Abs(hei - moveCard.Margin.Left) * 0.6 + 300))
-                    Dim anime = New ThicknessAnimation(New Thickness(cards * cardWidth - CardSet * cards, 0, 0, 0), time1) With {.DecelerationRatio = 1}
+                    Dim target As Double = (cards * cardWidth - overlap * cards)
+                    Dim time1 As New Duration(TimeSpan.FromMilliseconds(Math.Abs(target - moveCard.Margin.Left) * 0.6 + 300))
+                    Dim anime = New ThicknessAnimation(New Thickness(cards * cardWidth - overlap * cards, 0, 0, 0), time1) With {.DecelerationRatio = 1}
                     moveCard.BeginAnimation(Canvas.MarginProperty, anime, HandoffBehavior.SnapshotAndReplace)
                     cards += 1
                 End If
@@ -106,11 +106,11 @@ Partial Public Class ctlCardsHands
         End If
 
 
-        Dim time As New Duration(TimeSpan.FromMilliseconds(If(CardSet > 0, 400, lastCardSet * 0.7 + 200)))
+        Dim time As New Duration(TimeSpan.FromMilliseconds(If(overlap > 0, 400, showWidth * 0.7 + 200)))
         ' This runs after the repack loop, so SnapshotAndReplace gives the new card this slide-in
         ' even if the loop animated it too.
-        Dim Anime1 = New ThicknessAnimation(New Thickness(ActualWidth, 0, 0, 0), New Thickness(card_pos * cardWidth - card_pos * CardSet, 0, 0, 0), time) With {.DecelerationRatio = 1}
-        cCard.BeginAnimation(Canvas.MarginProperty, Anime1, HandoffBehavior.SnapshotAndReplace)
+        Dim slideIn = New ThicknessAnimation(New Thickness(ActualWidth, 0, 0, 0), New Thickness(card_pos * cardWidth - card_pos * overlap, 0, 0, 0), time) With {.DecelerationRatio = 1}
+        cCard.BeginAnimation(Canvas.MarginProperty, slideIn, HandoffBehavior.SnapshotAndReplace)
         cCard.Visibility = Visibility.Visible
     End Sub
     ''' <summary>
@@ -127,11 +127,11 @@ Partial Public Class ctlCardsHands
             Dim card As ctlCardBase
             Dim cCard As Canvas
             Dim cardWidth As Double = ctlCardBase.CardWidth
-            Dim CardSet As Double = allcards.Count * cardWidth - MeWidth
-            If CardSet < 0 OrElse allcards.Count = 1 Then
-                CardSet = 0
+            Dim overlap As Double = allcards.Count * cardWidth - MeWidth
+            If overlap < 0 OrElse allcards.Count = 1 Then
+                overlap = 0
             Else
-                CardSet = Int(CardSet / (allcards.Count - 1))
+                overlap = Int(overlap / (allcards.Count - 1))
             End If
             For i As Integer = 0 To allcards.Count - 1
                 If i < pnlCards.Children.Count Then
@@ -147,7 +147,7 @@ Partial Public Class ctlCardsHands
                 data = Split(allcards(i), "|")
                 card.SetNo(Val(data(0)), False)
                 cCard.BeginAnimation(Canvas.MarginProperty, Nothing)
-                cCard.Margin = New Thickness(i * cardWidth - i * CardSet, 0, 0, 0)
+                cCard.Margin = New Thickness(i * cardWidth - i * overlap, 0, 0, 0)
                 cCard.Visibility = Visibility.Visible
             Next
 
@@ -171,7 +171,7 @@ Partial Public Class ctlCardsHands
         ' Overflow after removal is spread over the gaps between remaining cards. With 7 cards, 1
         ' removed, width 100 and MeWidth 399, it is (600-399)/5 = 40.2 per card, so the last card
         ' ends at 399.
-        Dim CardSet As Double = (_nowCount - removeCount) * cardWidth - MeWidth
+        Dim overlap As Double = (_nowCount - removeCount) * cardWidth - MeWidth
         If _nowCount * cardWidth - MeWidth < 0 Then
             ' If the hand already fit and only the last card goes, nothing else moves. Its canvas
             ' is deleted outright instead of being parked.
@@ -180,12 +180,12 @@ Partial Public Class ctlCardsHands
                 _nowCount -= 1
                 Exit Sub
             Else
-                CardSet = 0
+                overlap = 0
             End If
-        ElseIf CardSet < 0 Then
-            CardSet = 0
+        ElseIf overlap < 0 Then
+            overlap = 0
         Else
-            CardSet /= _nowCount - removeCount - 1
+            overlap /= _nowCount - removeCount - 1
         End If
         Dim cCard As Canvas
         ' Removing from the highest index down keeps the lower indices valid while canvases move.
@@ -206,9 +206,9 @@ Partial Public Class ctlCardsHands
         Dim cards As Integer
         For Each moveCard As Canvas In pnlCards.Children
             If moveCard.Visibility = Visibility.Visible Then
-                Dim hei As Double = (cards * cardWidth - CardSet * cards)
-                Dim time1 As New Duration(TimeSpan.FromMilliseconds(Math.Abs(hei - moveCard.Margin.Left) * 0.6 + 300))
-                Dim anime = New ThicknessAnimation(New Thickness(cards * cardWidth - CardSet * cards, 0, 0, 0), time1) With {.DecelerationRatio = 1}
+                Dim target As Double = (cards * cardWidth - overlap * cards)
+                Dim time1 As New Duration(TimeSpan.FromMilliseconds(Math.Abs(target - moveCard.Margin.Left) * 0.6 + 300))
+                Dim anime = New ThicknessAnimation(New Thickness(cards * cardWidth - overlap * cards, 0, 0, 0), time1) With {.DecelerationRatio = 1}
                 moveCard.BeginAnimation(Canvas.MarginProperty, anime, HandoffBehavior.SnapshotAndReplace)
                 cards += 1
             End If
@@ -237,13 +237,13 @@ Partial Public Class ctlCardsHands
         Dim diffold = CardCount * cardWidth - oldSet
         ' Overflow is unchanged when only the height changed.
         If diffold = diff Then Exit Sub
-        Dim lastCardSet As Double = diff
-        If lastCardSet < 0 Then
-            lastCardSet = 0
+        Dim overlap As Double = diff
+        If overlap < 0 Then
+            overlap = 0
         Else
-            ' Here lastCardSet is the overlap per card. With 5 cards, width 100 and a new width of
+            ' Here overlap is the overlap per card. With 5 cards, width 100 and a new width of
             ' 400, it is Int(100/4) = 25.
-            lastCardSet = Int(lastCardSet / (CardCount - 1))
+            overlap = Int(overlap / (CardCount - 1))
         End If
         Dim ccard As Canvas
         Dim i As Integer
@@ -252,7 +252,7 @@ Partial Public Class ctlCardsHands
                 ' The first card stays at 0. Every child is moved, hidden ones included.
                 If i > 0 Then
                     Dim time As New Duration(TimeSpan.FromMilliseconds(300))
-                    Dim anime = New ThicknessAnimation(New Thickness(i * cardWidth - i * lastCardSet, 0, 0, 0), time) With {.DecelerationRatio = 1}
+                    Dim anime = New ThicknessAnimation(New Thickness(i * cardWidth - i * overlap, 0, 0, 0), time) With {.DecelerationRatio = 1}
                     ccard.BeginAnimation(Canvas.MarginProperty, anime, HandoffBehavior.SnapshotAndReplace)
                 End If
                 i += 1
@@ -263,7 +263,7 @@ Partial Public Class ctlCardsHands
                 ' animation left by AddCards would outrank the local margin, so it is cleared.
                 If i < CardCount Then
                     ccard.BeginAnimation(Canvas.MarginProperty, Nothing)
-                    ccard.Margin = New Thickness((CardCount - i - 1) * cardWidth - (CardCount - i - 1) * lastCardSet, 0, 0, 0)
+                    ccard.Margin = New Thickness((CardCount - i - 1) * cardWidth - (CardCount - i - 1) * overlap, 0, 0, 0)
                 End If
                 i += 1
             Next

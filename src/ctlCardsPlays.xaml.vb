@@ -98,17 +98,17 @@ Public Class ctlCardsPlays
         Dim index As Integer = _nowCount
         ' Overflow of the row once the new card is added. With CardWidth 100 and MeWidth 400, the
         ' fifth card (index 4) gives 500 - 400 = 100.
-        Dim spaceanime As Double = (index + 1) * ctlCardBase.CardWidth - MeWidth
+        Dim overlap As Double = (index + 1) * ctlCardBase.CardWidth - MeWidth
         Dim showWidth As Double
         ' The row still fits, or this is the first card, which has no gap to share an overflow.
         ' showWidth is the free space right of the new slot, and it sets how long the slide-in takes.
-        If spaceanime < 0 OrElse index = 0 Then
-            spaceanime = 0
+        If overlap < 0 OrElse index = 0 Then
+            overlap = 0
             showWidth = MeWidth - index * ctlCardBase.CardWidth
         Else
             ' The overflow is spread over the index gaps, so each card moves left by this much.
             ' 100 / 4 = 25 gives offsets 0, 75, 150, 225, 300.
-            spaceanime = CLng(spaceanime) / index
+            overlap = CLng(overlap) / index
             showWidth = ctlCardBase.CardWidth
         End If
 
@@ -146,7 +146,7 @@ Public Class ctlCardsPlays
         _nowCount += 1
 
         '間隠し
-        If spaceanime > 0 Then
+        If overlap > 0 Then
 
             ' Re-space every visible panel except the first, which stays at 0. Each animation
             ' lasts 0.6 ms per pixel of distance plus 300 ms.
@@ -155,8 +155,8 @@ Public Class ctlCardsPlays
                 If panel.Visibility = Visibility.Visible Then
                     If index > 0 Then
 
-                        Dim anime As New ThicknessAnimation(New Thickness((index * ctlCardBase.CardWidth) - (index * spaceanime), 0, 0, 0) _
-                                        , New Duration(TimeSpan.FromMilliseconds(Math.Abs((index * ctlCardBase.CardWidth) - (index * spaceanime) - panel.Margin.Left) * 0.6 + 300))) With {.DecelerationRatio = 1}
+                        Dim anime As New ThicknessAnimation(New Thickness((index * ctlCardBase.CardWidth) - (index * overlap), 0, 0, 0) _
+                                        , New Duration(TimeSpan.FromMilliseconds(Math.Abs((index * ctlCardBase.CardWidth) - (index * overlap) - panel.Margin.Left) * 0.6 + 300))) With {.DecelerationRatio = 1}
                         panel.BeginAnimation(FrameworkElement.MarginProperty, anime, HandoffBehavior.SnapshotAndReplace)
 
                     End If
@@ -168,8 +168,8 @@ Public Class ctlCardsPlays
 
         'カードアニメーション
         Dim anime2 As New ThicknessAnimation(New Thickness(ActualWidth, 0, 0, 0) _
-            , New Thickness((_nowCount - 1) * ctlCardBase.CardWidth - (_nowCount - 1) * spaceanime, 0, 0, 0) _
-            , New Duration(TimeSpan.FromMilliseconds(If(spaceanime > 0, 400, (showWidth * 0.7 + 200))))) With {.DecelerationRatio = 1}
+            , New Thickness((_nowCount - 1) * ctlCardBase.CardWidth - (_nowCount - 1) * overlap, 0, 0, 0) _
+            , New Duration(TimeSpan.FromMilliseconds(If(overlap > 0, 400, (showWidth * 0.7 + 200))))) With {.DecelerationRatio = 1}
         ' Slides the new card in from the right edge to its slot. This replaces anything the loop
         ' above started on the same panel.
         pnl.BeginAnimation(FrameworkElement.MarginProperty, anime2, HandoffBehavior.SnapshotAndReplace)
@@ -200,11 +200,11 @@ Public Class ctlCardsPlays
         Dim obj As ctlCardPlay
         Dim splitTemp As String()
         _nowCount = 0
-        Dim spaceanime As Double = listCard.Count * ctlCardBase.CardWidth - MeWidth
-        If spaceanime < 0 OrElse listCard.Count = 1 Then
-            spaceanime = 0
+        Dim overlap As Double = listCard.Count * ctlCardBase.CardWidth - MeWidth
+        If overlap < 0 OrElse listCard.Count = 1 Then
+            overlap = 0
         Else
-            spaceanime = CLng(spaceanime) / (listCard.Count - 1)
+            overlap = CLng(overlap) / (listCard.Count - 1)
         End If
 
         For n As Integer = 0 To listCard.Count - 1
@@ -239,7 +239,7 @@ Public Class ctlCardsPlays
             End With
 
             pnl.BeginAnimation(FrameworkElement.MarginProperty, Nothing)
-            pnl.Margin = New Thickness((n * ctlCardBase.CardWidth) - (n * spaceanime), 0, 0, 0)
+            pnl.Margin = New Thickness((n * ctlCardBase.CardWidth) - (n * overlap), 0, 0, 0)
             _nowCount += 1
             pnl.Visibility = Visibility.Visible
 
@@ -280,23 +280,23 @@ Public Class ctlCardsPlays
             Exit Sub
         End If
 
-        Dim befaftSpaceAnime As Double = e.PreviousSize.Width
-        Dim aftwidth As Double = e.NewSize.Width
+        Dim oldWidth As Double = e.PreviousSize.Width
+        Dim newWidth As Double = e.NewSize.Width
         ' Overflow at the new width, compared with the overflow at the old width. They are equal
         ' when only the height changed.
-        Dim befaftWidth As Double = (CardCount * ctlCardBase.CardWidth - aftwidth)
-        Dim befWidth As Double = (CardCount * ctlCardBase.CardWidth - befaftSpaceAnime)
+        Dim newOverflow As Double = (CardCount * ctlCardBase.CardWidth - newWidth)
+        Dim oldOverflow As Double = (CardCount * ctlCardBase.CardWidth - oldWidth)
 
-        If befaftWidth = befWidth Then
+        If newOverflow = oldOverflow Then
             Exit Sub
         End If
 
-        Dim spaceanime As Double = befaftWidth
-        If spaceanime < 0 Then
-            spaceanime = 0
+        Dim overlap As Double = newOverflow
+        If overlap < 0 Then
+            overlap = 0
         Else
             ' Integer division per gap. Five cards of width 100 in 420 pixels: 80 \ 4 = 20.
-            spaceanime = CLng(spaceanime) \ (CardCount - 1)
+            overlap = CLng(overlap) \ (CardCount - 1)
         End If
 
         Dim index As Integer = 0
@@ -305,7 +305,7 @@ Public Class ctlCardsPlays
             ' Every child is re-placed here, collapsed ones included.
             For Each pnl As Canvas In pnlCards.Children
                 If index > 0 Then
-                    Dim anime As New ThicknessAnimation(New Thickness((index * ctlCardBase.CardWidth) - (index * spaceanime), 0, 0, 0) _
+                    Dim anime As New ThicknessAnimation(New Thickness((index * ctlCardBase.CardWidth) - (index * overlap), 0, 0, 0) _
                     , New Duration(TimeSpan.FromMilliseconds(300))) With {.DecelerationRatio = 1}
                     pnl.BeginAnimation(FrameworkElement.MarginProperty, anime, HandoffBehavior.SnapshotAndReplace)
                 End If
@@ -320,7 +320,7 @@ Public Class ctlCardsPlays
                 ' left by AddCards would outrank the local margin, so it is cleared.
                 If index < CardCount Then
                     pnl.BeginAnimation(FrameworkElement.MarginProperty, Nothing)
-                    pnl.Margin = New Thickness(((CardCount - index - 1) * ctlCardBase.CardWidth) - ((CardCount - index - 1) * spaceanime), 0, 0, 0)
+                    pnl.Margin = New Thickness(((CardCount - index - 1) * ctlCardBase.CardWidth) - ((CardCount - index - 1) * overlap), 0, 0, 0)
                 End If
                 index += 1
             Next
