@@ -201,15 +201,15 @@ Public Class clsCard
                     ' after loading. The MemoryStream is left undisposed because the frame is
                     ' created with the default cache option and may still read from it. Do not
                     ' wrap it in Using.
-                    Dim xBitmapImage As New System.IO.MemoryStream(System.IO.File.ReadAllBytes(path))
-                    Me._image = System.Windows.Media.Imaging.BitmapFrame.Create(xBitmapImage)
+                    Dim stream As New System.IO.MemoryStream(System.IO.File.ReadAllBytes(path))
+                    Me._image = System.Windows.Media.Imaging.BitmapFrame.Create(stream)
                 Catch ex As Exception
                 End Try
                 ' Same rule for the tooltip picture: it starts as Nothing and stays Nothing on
                 ' any error, whether or not the main image loaded.
                 Try
-                    Dim xBitmapImage As New System.IO.MemoryStream(System.IO.File.ReadAllBytes(pathToolTip))
-                    Me._imageToolTip = System.Windows.Media.Imaging.BitmapFrame.Create(xBitmapImage)
+                    Dim stream As New System.IO.MemoryStream(System.IO.File.ReadAllBytes(pathToolTip))
+                    Me._imageToolTip = System.Windows.Media.Imaging.BitmapFrame.Create(stream)
                 Catch ex As Exception
                 End Try
 

@@ -148,15 +148,15 @@ Partial Public Class ctlCards
             ClearCards()
         Else
             Dim tmps() As String = cards.Split(","c)
-            Dim widths As Double = (tmps.Count * WidthCards) - MeWidth
+            Dim perDistance As Double = (tmps.Count * WidthCards) - MeWidth
             _widthCards = tmps.Count * WidthCards
             ' Fitting cards, or a single one, need no overlap. Otherwise _widthCards shrinks to
             ' MeWidth and the overrun is shared by n-1 gaps, so 4 cards of 100 in 349 start 83 apart.
-            If widths < 0 OrElse tmps.Count = 1 Then
-                widths = 0
+            If perDistance < 0 OrElse tmps.Count = 1 Then
+                perDistance = 0
             Else
-                _widthCards -= widths
-                widths /= tmps.Count - 1
+                _widthCards -= perDistance
+                perDistance /= tmps.Count - 1
             End If
             For i As Integer = 0 To tmps.Count - 1
                 Dim card As ctlCardBase
@@ -175,7 +175,7 @@ Partial Public Class ctlCards
 
                 ' An animation left by AddCards or RemoveCard would outrank the local margin.
                 cvs.BeginAnimation(FrameworkElement.MarginProperty, Nothing)
-                cvs.Margin = New Windows.Thickness((WidthCards - widths) * i, 0, 0, 0)
+                cvs.Margin = New Windows.Thickness((WidthCards - perDistance) * i, 0, 0, 0)
 
                 Dim tmp2() As String = Split(tmps(i), "|")
                 With card

@@ -46,8 +46,8 @@ Public Class ctlOutlineText
     ''' Registered only on this class's properties, so d is always a ctlOutlineText.
     ''' </summary>
     Private Shared Sub OnOutlineTextInvalidated(ByVal d As DependencyObject, ByVal e As DependencyPropertyChangedEventArgs)
-        Dim _outlinetextblock As ctlOutlineText = TryCast(d, ctlOutlineText)
-        _outlinetextblock.CreateText()
+        Dim outlineText As ctlOutlineText = TryCast(d, ctlOutlineText)
+        outlineText.CreateText()
     End Sub
 #End Region ' Events
 
